@@ -1,6 +1,7 @@
 Imports Microsoft.WindowsCE.Forms
 Imports System.Data.SqlTypes
 Imports System.Data.SqlServerCe
+Namespace Global
 ''' <summary>
 ''' Diese Klasse stellt die Sprachausgabe zur Verfügung
 ''' </summary>
@@ -62,11 +63,12 @@ Public Class int_pW_LanguageText
     Private Shared Function AppPath() As String
         'Dieser Part liefert den Pfad, von dem die ausführende Datei gestartet wurde zurück.
 
-        Dim Path As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName().CodeBase.ToString())
+        Dim Path As String = System.IO.Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly.GetName().CodeBase).LocalPath)
         Return Path
     End Function
 
 End Class
+End Namespace
 
 
 Public Class int_pW_DatabaseHandling

@@ -1,0 +1,31 @@
+Imports System.Data.SqlServerCe
+
+<TestFixture, Apartment(Threading.ApartmentState.STA)>
+Public Class StartTests
+    <SetUp> Public Sub Fresh()
+        Program.Reset()
+    End Sub
+
+    <Test> Public Sub FirstStartCreatesTheDatabaseAndALaterStartReadsTheSettingsBack()
+        Dim db As New int_pW_DatabaseHandling()
+        Assert.That(File.Exists(Path.Combine(Program.Folder, "dbCheckIt.sdf")))
+        Assert.That(modMain.swFirstRun)
+        modMain.intConDatabase = db.conDatabase
+        For Each table As String In {"tblListContent", "tblLists", "tblCategory", "tblExchange"}
+            Assert.That(Program.Scalar("SELECT COUNT(*) FROM " & table), [Is].EqualTo(0))
+        Next
+        Assert.That(Program.Scalar("SELECT fldAdd1 FROM tblConfigs WHERE fldID = 0"), [Is].EqualTo("1"))
+        Program.Execute("INSERT INTO tblCategory (fldCatName, fldDefault) VALUES ('Work', 1)")
+        Program.Execute("INSERT INTO tblCategory (fldCatName) VALUES ('Home')")
+        Program.Execute("UPDATE tblConfigs SET fldAutoTask = 1, fldDelItemByTask = 0, fldAdd1 = '0', fldAdd2 = '-1', fldAdd3 = '10', fldLastCatID = 'Home'")
+        db.conDatabase.Close()
+        modMain.swFirstRun = False
+
+        Dim header As String = Nothing
+        Program.Run(Sub(main) header = modMain.frmMain.lblHeader.Text)
+        Assert.That(modMain.setAutoTask And Not modMain.setDelItemByTask And Not modMain.swShowDetails)
+        Assert.That(modMain.wkFontSize, [Is].EqualTo(-1))
+        Assert.That(modMain.excludeCompleteTaskExport And Not modMain.excludeCompleteTaskOV)
+        Assert.That(header, Does.EndWith("Home"))
+    End Sub
+End Class
