@@ -84,4 +84,37 @@ Public Module Program
         Next
         cmd.ExecuteNonQuery()
     End Sub
+    ''' <summary>The text of a message box, or Nothing when the form is none.</summary>
+    Public Function MessageText(ByVal f As Form) As String
+        Dim field As Reflection.FieldInfo = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return If(field Is Nothing, Nothing, CStr(field.GetValue(f)))
+    End Function
+
+    ''' <summary>Clicks the button of a form (a message box's Yes, No, OK) that shows this text.</summary>
+    Public Sub Answer(ByVal f As Form, ByVal buttonText As String)
+        For Each c As Control In f.Controls
+            If TypeOf c Is Button AndAlso c.Text = buttonText Then
+                CType(c, Button).PerformClick()
+                Return
+            End If
+        Next
+        Throw New ArgumentException("no button " & buttonText & " on " & f.Text)
+    End Sub
+
+    ''' <summary>A tap on a cell of a list's row: raises its CellClick as the control does.</summary>
+    Public Sub Tap(ByVal list As Resco.Controls.AdvancedList, ByVal row As Integer, ByVal cell As Integer)
+        Dim handler As [Delegate] = CType(GetType(Resco.Controls.AdvancedList).GetField("CellClickEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(list), [Delegate])
+        Dim data As Resco.Controls.Row = list.DataRows(row)
+        handler.DynamicInvoke(list, New Resco.Controls.CellEventArgs(row, cell, data, data(cell)))
+    End Sub
+
+    ''' <summary>A click on a toolbar button.</summary>
+    Public Sub Press(ByVal bar As ToolBar, ByVal index As Integer)
+        GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(bar, {New ToolBarButtonClickEventArgs(bar.Buttons(index))})
+    End Sub
+
+    ''' <summary>A text of the program's language file.</summary>
+    Public Function Text(ByVal id As String) As String
+        Return modMain.int_pW_LanguageText.getMessage(id)
+    End Function
 End Module
