@@ -51,10 +51,27 @@ Public Module Program
                 busy.Pop()
             End Sub
         timer.Start()
-        modMain.Main()
-        timer.Dispose()
+        Try
+            modMain.Main()
+        Finally
+            timer.Dispose()
+            EndProcess()
+        End Try
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
         Assert.That(index, [Is].EqualTo(steps.Length), "steps run")
+    End Sub
+
+    ''' <summary>
+    ''' What the end of the program's process would end: the task store's event handlers of this
+    ''' start and its desktop sync watcher, so that the next start in this test process is alone.
+    ''' </summary>
+    Private Sub EndProcess()
+        Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance
+        For Each name As String In {"ItemAddEvent", "ItemChangeEvent", "ItemRemoveEvent", "ContextMenuEvent"}
+            GetType(InTheHand.WindowsMobile.PocketOutlook.OutlookSession).GetField(name, Hidden).SetValue(Nothing, Nothing)
+        Next
+        Dim exchange As Object = GetType(modMain).GetField("clsExchange", Hidden).GetValue(Nothing)
+        If exchange IsNot Nothing Then CType(exchange.GetType.GetField("fWatch", Hidden).GetValue(exchange), FileSystemWatcher).Dispose()
     End Sub
 
     ''' <summary>
