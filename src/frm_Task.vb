@@ -229,6 +229,7 @@ Public Class frm_Task : Inherits System.Windows.Forms.Form
                         ' If FromItemId or Delete throws, the UPDATE is skipped and fldOID keeps
                         ' the old id.
                         outLTask = CType(PimItem.FromItemId(New ItemId(CInt(dtItem.Tag))), Task)
+                        TaskEventEnabled = False
                         outLTask.Delete()
                         lSql = "UPDATE tblListContent SET fldOID = 0 WHERE fldItem = @Item"
                         lSql += " AND fldListName = @ListName"
