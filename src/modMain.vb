@@ -126,6 +126,8 @@ Public Module modMain
     Public Sub MakeToolbar(ByVal tbar As ToolBar, ByVal type As tbarType)
         tbar.Buttons.Clear()
         tbar.ImageList = frmMain.lstimg16
+        tbar.Dock = DockStyle.Bottom
+        tbar.BringToFront()
         Dim images() As Integer
         If type = tbarType.choice Then
             images = New Integer() {4, 6, 7}
