@@ -1,0 +1,314 @@
+Imports InTheHand.WindowsMobile.PocketOutlook
+
+<TestFixture, Apartment(Threading.ApartmentState.STA)>
+Public Class TaskTests
+    Private Const Del As String = "fldDelItemByTask = 0", Unlink As String = "fldDelItemByTask = 1"
+
+    ' A later start's database: folder Work (default, last shown) with list Shop holding the given
+    ' open items (dated 3/1/2026, normal priority); the first `linked` of them linked to device
+    ' tasks made from them. config: settings as SQL SET assignments.
+    Private Sub Prepare(ByVal config As String, ByVal linked As Integer, ByVal ParamArray items() As String)
+        Program.Reset()
+        Dim db As New int_pW_DatabaseHandling()
+        modMain.intConDatabase = db.conDatabase
+        Program.Execute("INSERT INTO tblCategory (fldCatName, fldDefault) VALUES ('Work', 1)")
+        Program.Execute("INSERT INTO tblLists (fldListName, fldCat) VALUES ('Shop', 'Work')")
+        For i As Integer = 0 To items.Length - 1
+            Dim id As Integer = 0
+            If i < linked Then
+                Dim t As New Task With {.Subject = items(i) & " (Shop)", .Categories = "Work", .StartDate = #3/1/2026#, .DueDate = #3/1/2026#}
+                t.Update()
+                id = t.ItemId.Value
+            End If
+            Program.Execute("INSERT INTO tblListContent (fldListName, fldCat, fldItem, fldInsert, fldEnds, fldFinish, fldOID, fldNote) VALUES ('Shop', 'Work', @p0, @p1, @p1, @p2, @p3, '')", items(i), #3/1/2026#, Data.SqlTypes.SqlDateTime.MinValue.Value, id)
+        Next
+        Program.Execute("UPDATE tblConfigs SET fldLastCatID = 'Work', " & config)
+        db.conDatabase.Close()
+        modMain.swFirstRun = False
+    End Sub
+
+    Private Function Tasks() As List(Of Task)
+        Return New OutlookSession().Tasks.Items
+    End Function
+
+    Private Function TaskOf(ByVal id As Integer) As Task
+        Return CType(PimItem.FromItemId(New ItemId(id)), Task)
+    End Function
+
+    Private Function Oid(ByVal item As String) As Object
+        Return Program.Scalar("SELECT fldOID FROM tblListContent WHERE fldItem = @p0", item)
+    End Function
+
+    ' Mono fires no tick of a timer while its own tick runs, so Program.Run's steps stall in a
+    ' dialog that a step opens. This step runs opener; fresh timers run the inner steps on the
+    ' dialogs it opens meanwhile and close what is left open after them.
+    Private Function Opens(ByVal opener As Action(Of Form), ByVal ParamArray inner() As Action(Of Form)) As Action(Of Form)
+        Return Sub(f)
+                   Dim index As Integer = 0, failure As Exception = Nothing
+                   Dim t As New Timer With {.Interval = 150}
+                   AddHandler t.Tick, Sub()
+                                          Dim top As Form = Program.TopForm()
+                                          If top Is f OrElse top Is Nothing Then Return
+                                          If index >= inner.Length Then
+                                              top.Close()
+                                              Return
+                                          End If
+                                          index += 1
+                                          Try
+                                              inner(index - 1)(top)
+                                          Catch ex As Exception
+                                              failure = ex
+                                              index = inner.Length
+                                          End Try
+                                      End Sub
+                   t.Start()
+                   opener(f)
+                   t.Dispose()
+                   If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+                   Assert.That(index, [Is].EqualTo(inner.Length), "dialog steps run")
+               End Sub
+    End Function
+
+    Private Function Answers(ByVal button As String, Optional ByVal seen As List(Of String) = Nothing) As Action(Of Form)
+        Return Sub(d)
+                   If seen IsNot Nothing Then seen.Add(Program.MessageText(d))
+                   Program.Answer(d, button)
+               End Sub
+    End Function
+
+    Private Function Store(ByVal subject As String, ByVal complete As Boolean) As Integer
+        Dim t As New Task With {.Subject = subject, .Categories = "Home", .StartDate = #3/2/2026#, .DueDate = #3/6/2026#, .Importance = Importance.High, .Body = "note of " & subject}
+        t.Update()
+        t.Complete = complete
+        t.Update()
+        Return t.ItemId.Value
+    End Function
+
+    Private Function Row(ByVal item As String) As Resco.Controls.Row
+        For Each r As Resco.Controls.Row In modMain.frmMain.ladvList.DataRows
+            If r.TemplateIndex = 2 AndAlso r(1).ToString = item Then Return r
+        Next
+        Return Nothing
+    End Function
+
+    Private Sub Expand(ByVal main As Form)
+        Program.Tap(modMain.frmMain.ladvList, 0, 1)
+    End Sub
+
+    Private Sub OpenTasksDialog(ByVal main As Form)
+        Expand(main)
+        Program.Tap(modMain.frmMain.ladvList, 0, 8)
+    End Sub
+
+    Private Function Tick(ByVal ParamArray states() As Boolean) As Action(Of Form)
+        Return Sub(d)
+                   Dim f As frm_Task = CType(d, frm_Task)
+                   For i As Integer = 0 To states.Length - 1
+                       CType(f.dtvItems.Items(i), Resco.Controls.ItemCheckBox).Checked = states(i)
+                   Next
+                   Program.Press(f.tbarMain, 1)
+               End Sub
+    End Function
+
+    ' Job 10
+    <Test> Public Sub TasksDialogLinksTickedItemsAndUnlinksUnticked()
+        Prepare(Del, 0, "Apples", "Bread", "Milk")
+        Program.Run(Opens(AddressOf OpenTasksDialog, Tick(True, True, False)))
+        Dim a As Integer = Oid("Apples"), b As Integer = Oid("Bread")
+        Assert.That(a <> 0 And b <> 0 And a <> b And Oid("Milk") = 0)
+        Assert.That(TaskOf(a).Subject, [Is].EqualTo("Apples (Shop)"))
+        Assert.That(Tasks().Count, [Is].EqualTo(2))
+        Program.Run(Opens(AddressOf OpenTasksDialog, Tick(False, False, False)))
+        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent WHERE fldOID = 0"), [Is].EqualTo(3))
+        Assert.That(Tasks(), [Is].Empty)
+    End Sub
+
+    <Test> Public Sub TasksDialogHeaderBoxTicksAllAndExportSettingLeavesCompletedOut()
+        Prepare(Unlink, 0, "Apples", "Bread", "Milk")
+        Program.Run(Sub(m) Program.Execute("UPDATE tblListContent SET fldBilled = 1 WHERE fldItem = 'Milk'"),
+                    Opens(AddressOf OpenTasksDialog, Sub(d)
+                                                         Dim f As frm_Task = CType(d, frm_Task)
+                                                         Assert.That(f.dtvItems.Items.Count, [Is].EqualTo(3))
+                                                         CType(f.dtvListName.Items(0), Resco.Controls.ItemCheckBox).CheckState = CheckState.Checked
+                                                         Program.Press(f.tbarMain, 1)
+                                                     End Sub))
+        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent WHERE fldOID = 0"), [Is].EqualTo(0))
+        Assert.That(TaskOf(Oid("Milk")).Complete)
+        Program.Execute("UPDATE tblConfigs SET fldAdd3 = '1'")
+        Program.Run(Opens(AddressOf OpenTasksDialog, Sub(d)
+                                                         Dim f As frm_Task = CType(d, frm_Task)
+                                                         Assert.That(f.dtvItems.Items.Count, [Is].EqualTo(2))
+                                                         CType(f.dtvListName.Items(0), Resco.Controls.ItemCheckBox).CheckState = CheckState.Unchecked
+                                                         Program.Press(f.tbarMain, 1)
+                                                     End Sub))
+        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent WHERE fldOID = 0"), [Is].EqualTo(2))
+        Assert.That(Tasks().Count, [Is].EqualTo(1))
+    End Sub
+
+    ' Job 6, task part
+    <Test> Public Sub NewItemGetsItsTaskEditingUpdatesItCancellingDeletesIt()
+        Prepare(Unlink & ", fldAutoTask = 1", 0)
+        Program.Run(Opens(Sub(m) Program.Tap(modMain.frmMain.ladvList, 0, 3),
+                          Sub(d)
+                              Dim e As frm_Enter = CType(d, frm_Enter)
+                              e.detViewInsEdit.Items(0).Value = "Eggs"
+                              e.cmdPriorHigh.PerformClick()
+                              e.detViewInsEditDetails.Items(0).Value = #3/2/2026#
+                              e.detViewInsEditDetails.Items(1).Value = #3/5/2026#
+                              e.detViewInsEditDetails.Items("fldNote").Value = "free range"
+                              Program.Press(e.tbarMain, 1)
+                          End Sub),
+                    AddressOf Expand,
+                    Opens(Sub(m) Program.Tap(modMain.frmMain.ladvList, 1, 2),
+                          Sub(d)
+                              Dim e As frm_Enter = CType(d, frm_Enter)
+                              CType(e.detViewInsEditDetails.Items(2), Resco.Controls.ItemComboBox).SelectedIndex = 1
+                              e.detViewInsEditDetails.Items("fldNote").Value = "brown"
+                              Program.Press(e.tbarMain, 1)
+                          End Sub),
+                    Opens(Sub(m) Program.Tap(modMain.frmMain.ladvList, 0, 3),
+                          Sub(d)
+                              Dim e As frm_Enter = CType(d, frm_Enter)
+                              e.detViewInsEdit.Items(0).Value = "Flour"
+                              e.cmdSave.PerformClick()
+                              Assert.That(Tasks().Count, [Is].EqualTo(2))
+                          End Sub,
+                          Opens(Sub(d) Program.Press(CType(d, frm_Enter).tbarMain, 0), Answers("Yes"))))
+        Dim t As Task = TaskOf(Oid("Eggs"))
+        Assert.That(t.Subject & "|" & t.Categories & "|" & t.Importance.ToString & "|" & t.StartDate & "|" & t.DueDate, [Is].EqualTo("Eggs (Shop)|Work|High|" & #3/2/2026# & "|" & #3/5/2026#))
+        Assert.That(t.Body = "brown" And t.Complete)
+        Assert.That(Tasks().Count, [Is].EqualTo(1))
+        Assert.That(Oid("Flour"), [Is].Null)
+    End Sub
+
+    ' Job 11
+    <Test> Public Sub TaskImportIsRefusedUnregisteredAndBehindTheLicenceImportsTickedTasks()
+        Prepare(Unlink, 1, "Apples")
+        Dim call1 As Integer = Store("Call Bob", True)
+        Store("Pay rent", False)
+        Dim seen As New List(Of String)
+        Program.Run(Opens(Sub(m)
+                              modMain.frmMain.sysMenuData.PerformClick()
+                              Program.Tap(modMain.frmMain.advL_MenuSys, 1, 1)
+                          End Sub, Answers("OK", seen)),
+                    Opens(Sub(m) Call New frm_TaskImport().ShowDialog(),
+                          Sub(d)
+                              Dim f As frm_TaskImport = CType(d, frm_TaskImport)
+                              Assert.That(f.dtvItems.Items.Count, [Is].EqualTo(2))
+                              CType(f.dtvItems.Items(0), Resco.Controls.ItemCheckBox).Checked = True
+                              f.cmdSave.PerformClick()
+                              Assert.That(f.dtvItems.Items.Count, [Is].EqualTo(1))
+                              Program.Press(f.tbarMain, 0)
+                          End Sub))
+        Assert.That(seen, [Is].EqualTo({Program.Text("msgInf_NoTasksImpInShareware")}))
+        Assert.That(Program.Scalar("SELECT fldListName || fldCat || fldItem || fldPriority || fldBilled || fldNote FROM tblListContent WHERE fldOID = @p0", call1), [Is].EqualTo("ShopWorkCall Bob21note of Call Bob"))
+        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent WHERE fldOID = @p0 AND fldInsert = @p1 AND fldEnds = @p2 AND fldFinish = @p3", call1, #3/2/2026#, #3/6/2026#, TaskOf(call1).DateCompleted), [Is].EqualTo(1))
+        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent"), [Is].EqualTo(2))
+    End Sub
+
+    <Test> Public Sub TaskImportSaysWhenThereAreNoTasksOrNoLists()
+        Prepare(Unlink, 0)
+        Dim seen As New List(Of String)
+        Dim check As Action(Of Form) = Sub(d)
+                                           Assert.That(CType(d, frm_TaskImport).cmdSave.Enabled, [Is].False)
+                                           d.Close()
+                                       End Sub
+        Program.Run(Opens(Sub(m) Call New frm_TaskImport().ShowDialog(), Answers("OK", seen), check),
+                    Sub(m)
+                        Store("Call Bob", False)
+                        Program.Execute("DELETE FROM tblLists")
+                    End Sub,
+                    Opens(Sub(m) Call New frm_TaskImport().ShowDialog(), Answers("OK", seen), check))
+        Assert.That(seen, [Is].EqualTo({Program.Text("msgInf_NoTasksForImport"), Program.Text("msgInf_NoListForImport")}))
+    End Sub
+
+    ' Job 12
+    <Test> Public Sub StartSyncTakesChangedTasksAndDeletesItemsOfDeletedTasks()
+        Prepare(Del, 2, "Apples", "Bread", "Milk")
+        Dim t As Task = TaskOf(1)
+        t.Complete = True
+        t.Body = "ripe"
+        t.Importance = Importance.High
+        t.DueDate = #3/9/2026#
+        t.Update()
+        TaskOf(2).Delete()
+        Program.Run(Sub(m) Assert.That(Row("Bread"), [Is].Null))
+        Assert.That(Program.Scalar("SELECT fldBilled || fldNote || fldPriority FROM tblListContent WHERE fldOID = 1"), [Is].EqualTo("1ripe2"))
+        Assert.That(Program.Scalar("SELECT fldEnds FROM tblListContent WHERE fldOID = 1"), [Is].EqualTo(#3/9/2026#))
+        Assert.That(Program.Scalar("SELECT fldFinish FROM tblListContent WHERE fldOID = 1"), [Is].EqualTo(TaskOf(1).DateCompleted))
+        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent"), [Is].EqualTo(2))
+    End Sub
+
+    <Test> Public Sub MenuSyncShowsItsPanelAndUnlinksItemsOfDeletedTasksWhenSetSo()
+        Prepare(Unlink, 2, "Apples", "Bread")
+        Dim shown As Boolean = False
+        Program.Run(Sub(m)
+                        Dim watch As New Timer With {.Interval = 1}
+                        AddHandler watch.Tick, Sub() shown = shown Or modMain.frmMain.pnlSyncOut.Visible
+                        watch.Start()
+                        ' The task goes from the store without a word to the program.
+                        Dim doc As New Xml.XmlDocument, store As String = Path.Combine(Program.Folder, "tasks.xml")
+                        doc.Load(store)
+                        doc.DocumentElement.RemoveChild(doc.SelectSingleNode("/tasks/task[id='1']"))
+                        doc.Save(store)
+                        modMain.frmMain.sysMenuData.PerformClick()
+                        Program.Tap(modMain.frmMain.advL_MenuSys, 2, 1)
+                        watch.Dispose()
+                    End Sub)
+        Assert.That(shown, "shown")
+        Assert.That(modMain.frmMain.pnlSyncOut.Visible, [Is].False)
+        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent WHERE fldOID = 0"), [Is].EqualTo(1))
+        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent"), [Is].EqualTo(2))
+    End Sub
+
+    ' Job 13
+    <Test> Public Sub DeviceTaskChangesAndDeletionsReachTheRowsAndTheScreen()
+        Prepare(Del, 2, "Apples", "Bread")
+        Program.Run(AddressOf Expand,
+                    Sub(m)
+                        Dim t As Task = TaskOf(1)
+                        t.Complete = True
+                        t.Body = "ripe"
+                        t.Update()
+                        Assert.That(Row("Apples")(0), [Is].EqualTo(1))
+                        TaskOf(2).Delete()
+                        Assert.That(Row("Bread"), [Is].Null)
+                    End Sub)
+        Assert.That(Program.Scalar("SELECT fldBilled || fldNote FROM tblListContent WHERE fldOID = 1"), [Is].EqualTo("1ripe"))
+        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent"), [Is].EqualTo(1))
+    End Sub
+
+    <Test> Public Sub OwnTaskChangeIsSkippedOnceAndDeviceDeletionUnlinksWhenSetSo()
+        Prepare(Unlink, 1, "Apples")
+        Program.Run(Sub(m) Program.Execute("UPDATE tblListContent SET fldNote = 'mine'"),
+                    AddressOf Expand,
+                    Sub(m)
+                        Program.Tap(modMain.frmMain.ladvList, 1, 0)
+                        Assert.That(TaskOf(1).Complete And modMain.TaskEventEnabled)
+                        Assert.That(Program.Scalar("SELECT fldNote FROM tblListContent"), [Is].EqualTo("mine"))
+                        TaskOf(1).Update()
+                        Assert.That(Program.Scalar("SELECT fldNote FROM tblListContent"), [Is].EqualTo(""))
+                        TaskOf(1).Delete()
+                        Assert.That(Row("Apples")(5), [Is].EqualTo(0))
+                    End Sub)
+        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent WHERE fldOID = 0"), [Is].EqualTo(1))
+    End Sub
+
+    ' Deleting a list or a folder deletes the tasks of its items.
+    <Test> Public Sub DeletingAListOrAFolderDeletesItsItemsTasks()
+        Prepare(Del, 3, "Apples", "Bread", "Milk")
+        Program.Run(Sub(m)
+                        Program.Execute("INSERT INTO tblCategory (fldCatName) VALUES ('Home')")
+                        Program.Execute("INSERT INTO tblLists (fldListName, fldCat) VALUES ('Trip', 'Home')")
+                        Program.Execute("UPDATE tblListContent SET fldCat = 'Home', fldListName = 'Trip' WHERE fldItem <> 'Apples'")
+                    End Sub,
+                    Opens(Sub(m) Program.Tap(modMain.frmMain.ladvList, 0, 5), Answers("Yes")),
+                    Sub(m)
+                        Assert.That(Tasks().Count, [Is].EqualTo(2))
+                        modMain.frmMain.cmdCategory.PerformClick()
+                    End Sub,
+                    Opens(Sub(m) Program.Tap(modMain.frmMain.ladvChoice, 0, 4), Answers("Yes")))
+        Assert.That(Tasks(), [Is].Empty)
+        Assert.That(Program.Scalar("SELECT (SELECT COUNT(*) FROM tblListContent) + (SELECT COUNT(*) FROM tblLists) + (SELECT COUNT(*) FROM tblCategory)"), [Is].EqualTo(1))
+    End Sub
+End Class
