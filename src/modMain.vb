@@ -121,10 +121,11 @@ Public Module modMain
 
     ''' <summary>
     ''' Fills a toolbar with its three buttons: 0 back (choice) or cancel (dialog), 1 new (choice)
-    ''' or save (dialog), 2 help.
+    ''' or save (dialog), 2 help. It sits at the bottom, where the device shows it.
     ''' </summary>
     Public Sub MakeToolbar(ByVal tbar As ToolBar, ByVal type As tbarType)
         tbar.Buttons.Clear()
+        tbar.Dock = DockStyle.Bottom
         tbar.ImageList = frmMain.lstimg16
         Dim images() As Integer
         If type = tbarType.choice Then
