@@ -346,7 +346,7 @@ Namespace Resco.Controls
                 Return Box.SelectedIndex
             End Get
             Set(value As Integer)
-                Box.SelectedIndex = value
+                If value < Box.Items.Count Then Box.SelectedIndex = value
             End Set
         End Property
 
