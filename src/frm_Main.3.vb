@@ -46,8 +46,11 @@ Partial Public Class frm_Main
                 result = int_Form.ShowDialog
 
                 ' Abort from the wizard exits the application, so none of the screen set-up below
-                ' runs.
+                ' runs. The section is Lists already, so frm_Main_Closing lets the exit through, and
+                ' the menu is dropped, since Mono cannot attach it to a window closed during Load.
                 If result = Windows.Forms.DialogResult.Abort Then
+                    wkCurrSection = Sections.Lists
+                    Me.Menu = Nothing
                     Application.Exit()
                 Else
                     If SIP.Enabled Then SIP.Enabled = False
@@ -476,7 +479,7 @@ Partial Public Class frm_Main
                 advL_MenuSys.Visible = True
 
             Case MenuType.mnuData
-                Dim SysPos As Point = New Point(0, Me.Height - 124)
+                Dim SysPos As Point = New Point(0, Me.ClientSize.Height - 124)
                 advL_MenuSys.DataRows.Clear()
                 '
                 Dim RowItem As Resco.Controls.Row = New Resco.Controls.Row(0, 0, 2)
