@@ -868,12 +868,12 @@ Public Class frm_Enter
     ''' Deletes the organizer tasks for the entries added in this session. Each name shown in
     ''' advList is looked up in tblListContent for its fldOID in the current list and category. This
     ''' has to run before the rollback in Closing, because the rollback removes the very rows this
-    ''' lookup reads. When setAutoTask is off, no tasks were created, so the method returns True at
-    ''' once.
+    ''' lookup reads. When setAutoTask is off, or the entries are folders or lists, no tasks were
+    ''' created, so the method returns True at once.
     ''' </summary>
     Private Function DelTasks() As Boolean
 
-        If Not setAutoTask Then
+        If Not setAutoTask OrElse currtype <> SectType.Item Then
             Return True
         End If
         Dim rs As SqlCeCommand
