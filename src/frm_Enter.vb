@@ -392,9 +392,9 @@ Public Class frm_Enter
                 rsData.Close()
                 rsData.Dispose()
                 rs.Dispose()
-                ' Load has just opened the details panel with SizeInsertPanel(True). This click
-                ' toggles it closed again, since a category has nothing to show there.
-                Me.cmdDetails.PerformClick()
+                ' Load has just opened the details panel with SizeInsertPanel(True). It is closed
+                ' again, since a category has nothing to show there.
+                SizeInsertPanel(False)
             Case SectType.Item
                 LoadComboData(False)
                 sqlString = "SELECT * FROM tblListContent WHERE fldListName = @ListName"
@@ -770,8 +770,9 @@ Public Class frm_Enter
         ' Keeps the two dates consistent. Clearing either date clears both. Setting one while the
         ' other is empty copies it across. A start after the due date moves the due date up to it,
         ' and a due date before the start pulls the start back. Example: start 10 Mar and a new
-        ' due date of 5 Mar gives start 5 Mar.
-        If swLoaded AndAlso TypeOf e.item Is ItemDateTime Then
+        ' due date of 5 Mar gives start 5 Mar. The finish date (item 3) follows the status and
+        ' takes no part, so reopening an item keeps its dates.
+        If swLoaded AndAlso TypeOf e.item Is ItemDateTime AndAlso e.index < 3 Then
             If e.item.Value = ItemDateTime.NoneDateTime Then
                 Me.detViewInsEditDetails.Items(0).Value = ItemDateTime.NoneDateTime
                 Me.detViewInsEditDetails.Items(1).Value = ItemDateTime.NoneDateTime
