@@ -8,5 +8,15 @@ Namespace Mooseworks
         Public Property BorderSize As Short
         Public Property MaxLimit As Double
         Public Property MinLimit As Double
+
+        ''' <summary>
+        ''' Draws the text itself, cut off at the edges: Mono's Label leaves out a line of text that does
+        ''' not fit in whole, and here the bold line of a 16-pixel header is taller than on the device.
+        ''' </summary>
+        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+            Dim flags As TextFormatFlags = TextFormatFlags.NoPrefix Or TextFormatFlags.EndEllipsis
+            If TextAlign.ToString.EndsWith("Center") Then flags = flags Or TextFormatFlags.HorizontalCenter
+            TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, ForeColor, flags)
+        End Sub
     End Class
 End Namespace
