@@ -125,6 +125,8 @@ Public Module modMain
     ''' </summary>
     Public Sub MakeToolbar(ByVal tbar As ToolBar, ByVal type As tbarType)
         tbar.Buttons.Clear()
+        If tbar.Dock <> DockStyle.Bottom Then tbar.Parent.Height += tbar.Height ' below the content, as on the device
+        tbar.Dock = DockStyle.Bottom
         tbar.ImageList = frmMain.lstimg16
         Dim images() As Integer
         If type = tbarType.choice Then
