@@ -100,7 +100,8 @@ Partial Public Class frm_Main
                     sqlCmnd = New SqlCeCommand(strSQL, intConDatabase)
                     i = sqlCmnd.ExecuteScalar
                     ' Counts all rows, linked or not. An unregistered database with 7 or more rows
-                    ' shows the notice, and cancelling frm_Info exits the application.
+                    ' shows the notice, and cancelling frm_Info exits the application. The menu is
+                    ' dropped first, since Mono cannot attach it to a window closed during Load.
                     If i > 6 Then
                         With int_pW_LanguageText
                             MessageBox.Show(.getMessage("msgInf_RegisteredDatabase"), .getMessage("msgCapt_Info"), MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
@@ -108,6 +109,7 @@ Partial Public Class frm_Main
                         Cursor.Current = Cursors.WaitCursor
                         Dim int_Form As New frm_Info
                         If int_Form.ShowDialog = DialogResult.Cancel Then
+                            Me.Menu = Nothing
                             Application.Exit()
                         End If
                     End If
@@ -446,9 +448,9 @@ Partial Public Class frm_Main
 
         Select Case wkMenuIndex
             Case MenuType.mnuExtra
-                ' The top is the form height minus the menu height, so the menu's bottom edge sits
-                ' at the form's bottom. It takes 62 pixels for two rows and 124 for four.
-                Dim SysPos As Point = New Point(70, Me.Height - 62)
+                ' The top is the client height minus the menu height, so the menu's bottom edge sits
+                ' at the client area's bottom. It takes 62 pixels for two rows and 124 for four.
+                Dim SysPos As Point = New Point(70, Me.ClientSize.Height - 62)
                 advL_MenuSys.DataRows.Clear()
                 '
                 Dim RowItem As Resco.Controls.Row = New Resco.Controls.Row(0, 0, 2)
@@ -476,7 +478,7 @@ Partial Public Class frm_Main
                 advL_MenuSys.Visible = True
 
             Case MenuType.mnuData
-                Dim SysPos As Point = New Point(0, Me.Height - 124)
+                Dim SysPos As Point = New Point(0, Me.ClientSize.Height - 124)
                 advL_MenuSys.DataRows.Clear()
                 '
                 Dim RowItem As Resco.Controls.Row = New Resco.Controls.Row(0, 0, 2)
