@@ -16,6 +16,8 @@ Public Class cls_Exchange
         ' Only file name changes are watched, so writes to an existing lock file raise no events.
         fWatch.NotifyFilter = NotifyFilters.FileName
         fWatch.EnableRaisingEvents = True
+        ' The events are handed to the form's thread, which owns the form and the connection.
+        fWatch.SynchronizingObject = frm
         ' handlers for the file system events
         AddHandler fWatch.Created, AddressOf FileCreated
         AddHandler fWatch.Deleted, AddressOf FileDeleted
