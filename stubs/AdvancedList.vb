@@ -102,8 +102,19 @@ Namespace Resco.Controls
     End Class
 
     Public Class RowTemplate
+        Friend Owner As AdvancedList
+        Private mHeight As Integer = 16
         Public Property Name As String
-        Public Property Height As Integer = 16
+        ''' <summary>Setting it redraws the list (the callers set it after changing the template's fonts).</summary>
+        Public Property Height As Integer
+            Get
+                Return mHeight
+            End Get
+            Set(value As Integer)
+                mHeight = value
+                Owner?.Invalidate()
+            End Set
+        End Property
         Public Property BackColor As Color
         Public Property ForeColor As Color
         Public ReadOnly Property CellTemplates As New List(Of Cell)
@@ -189,6 +200,20 @@ Namespace Resco.Controls
         End Sub
     End Class
 
+    Public Class TemplateCollection
+        Inherits ObjectModel.Collection(Of RowTemplate)
+        Private ReadOnly owner As AdvancedList
+
+        Friend Sub New(list As AdvancedList)
+            owner = list
+        End Sub
+
+        Protected Overrides Sub InsertItem(index As Integer, t As RowTemplate)
+            t.Owner = owner
+            MyBase.InsertItem(index, t)
+        End Sub
+    End Class
+
     Public Class DbConnector
         Public Property SelectedTemplateIndex As Integer
     End Class
@@ -213,7 +238,7 @@ Namespace Resco.Controls
         Inherits Control
         Private ReadOnly bar As New VScrollBar With {.Dock = DockStyle.Right, .Visible = False, .SmallChange = 16}
 
-        Public ReadOnly Property Templates As New List(Of RowTemplate)
+        Public ReadOnly Property Templates As TemplateCollection
         Public ReadOnly Property DataRows As RowCollection
         Public ReadOnly Property DbConnector As New DbConnector
         Public Property GridColor As Color = Color.LightGray
@@ -226,6 +251,7 @@ Namespace Resco.Controls
 
         Public Sub New()
             DataRows = New RowCollection(Me)
+            Templates = New TemplateCollection(Me)
             SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or
                      ControlStyles.ResizeRedraw Or ControlStyles.Selectable, True)
             SetStyle(ControlStyles.StandardDoubleClick, False)
