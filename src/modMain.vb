@@ -125,10 +125,10 @@ Public Module modMain
     ''' </summary>
     Public Sub MakeToolbar(ByVal tbar As ToolBar, ByVal type As tbarType)
         tbar.Buttons.Clear()
-        tbar.Dock = DockStyle.Bottom
-        tbar.ImageList = frmMain.lstimg16
+        If tbar.Dock <> DockStyle.Bottom Then tbar.Parent.Height += tbar.Height ' below the content, as on the device
         tbar.Dock = DockStyle.Bottom
         tbar.BringToFront()
+        tbar.ImageList = frmMain.lstimg16
         Dim images() As Integer
         If type = tbarType.choice Then
             images = New Integer() {4, 6, 7}
