@@ -154,7 +154,7 @@ Public Class cls_Exchange
                 End If
                 strCp = strCp & myReader("fldPriority") & ", "
                 ' finish
-                If myReader("fldChecked") = 1 Then
+                If myReader("fldChecked") = True Then
                     strCp = strCp & "GetDate(), "
                 Else
                     ' An unfinished item stores the SqlDateTime minimum instead of a finish time.
