@@ -9,15 +9,10 @@ Public Class ExchangeTests
 
     ''' <summary>A kept database with the default folder Home and its list Groceries.</summary>
     <SetUp> Public Sub Prepare()
-        Program.Reset()
         modMain.wkOldFontSize = 0
         File.Delete(Lock)
-        Dim db As New int_pW_DatabaseHandling()
-        modMain.intConDatabase = db.conDatabase
-        Program.Execute("INSERT INTO tblCategory (fldCatName, fldDefault) VALUES ('Home', 1)")
-        Program.Execute("INSERT INTO tblLists (fldListName, fldCat) VALUES ('Groceries', 'Home')")
-        db.conDatabase.Close()
-        modMain.swFirstRun = False
+        Program.Seed("INSERT INTO tblCategory (fldCatName, fldDefault) VALUES ('Home', 1)",
+                     "INSERT INTO tblLists (fldListName, fldCat) VALUES ('Groceries', 'Home')")
     End Sub
 
     Private Shared Sub WaitFor(ByVal done As Func(Of Boolean))
@@ -31,7 +26,7 @@ Public Class ExchangeTests
 
     ''' <summary>
     ''' A desktop sync as the desktop runs it: x.lock is created, the rows (fldCatName, fldListName,
-    ''' fldItem, fldStarts, fldEnds, fldMakeTask; Nothing leaves a column to its default) are written
+    ''' fldItem, fldStarts, fldEnds, fldMakeTask, fldChecked; Nothing leaves a column to its default) are written
     ''' into tblExchange through a connection of its own, and x.lock is deleted.
     ''' </summary>
     Private Shared Sub Sync(ByVal ParamArray rows()() As Object)
@@ -39,7 +34,7 @@ Public Class ExchangeTests
         WaitFor(Function() Not modMain.frmMain.Enabled)
         Dim con As New SqlCeConnection With {.ConnectionString = "Data Source = " & Path.Combine(Program.Folder, "dbCheckIt.sdf")}
         con.Open()
-        Dim columns() As String = {"fldCatName", "fldListName", "fldItem", "fldStarts", "fldEnds", "fldMakeTask"}
+        Dim columns() As String = {"fldCatName", "fldListName", "fldItem", "fldStarts", "fldEnds", "fldMakeTask", "fldChecked"}
         For Each row() As Object In rows
             Dim names As New List(Of String), values As New List(Of String), cmd As New SqlCeCommand("", con)
             For i As Integer = 0 To row.Length - 1
@@ -55,10 +50,6 @@ Public Class ExchangeTests
         File.Delete(Lock)
         WaitFor(Function() modMain.frmMain.Enabled)
     End Sub
-
-    Private Shared Function Count(ByVal where As String) As Integer
-        Return CInt(Program.Scalar("SELECT COUNT(*) FROM " & where))
-    End Function
 
     <Test> Public Sub ALockFileLocksTheWindowAndItsRemovalImportsTheDesktopRows()
         Dim locked As Boolean, notice As String = Nothing, state As ConnectionState
@@ -76,13 +67,13 @@ Public Class ExchangeTests
                      {"Office", "Projects", "Mail", #12/17/2026#, #12/19/2026#, True})
                 Assert.That(modMain.frmMain.pnlDBLocked.Visible, [Is].False)
                 Assert.That(modMain.frmMain.pnlMainControl.Visible, "the lists show")
-                Assert.That(Count("tblExchange"), [Is].EqualTo(0))
-                Assert.That(Count("tblCategory WHERE fldCatName = 'Office'"), [Is].EqualTo(1))
-                Assert.That(Count("tblLists WHERE fldCat = 'Office' AND fldListName = 'Projects'"), [Is].EqualTo(1))
-                Assert.That(Count("tblListContent WHERE fldCat = 'Office' AND fldListName = 'Projects'"), [Is].EqualTo(3))
+                Assert.That(Program.Count("tblExchange"), [Is].EqualTo(0))
+                Assert.That(Program.Count("tblCategory WHERE fldCatName = 'Office'"), [Is].EqualTo(1))
+                Assert.That(Program.Count("tblLists WHERE fldCat = 'Office' AND fldListName = 'Projects'"), [Is].EqualTo(1))
+                Assert.That(Program.Count("tblListContent WHERE fldCat = 'Office' AND fldListName = 'Projects'"), [Is].EqualTo(3))
                 Dim oid As Integer = CInt(Program.Scalar("SELECT fldOID FROM tblListContent WHERE fldItem = 'Mail'"))
                 Assert.That(CType(PimItem.FromItemId(New ItemId(oid)), Task).Subject, [Is].EqualTo("Mail (Projects)"))
-                Assert.That(Count("tblListContent WHERE fldItem <> 'Mail' AND fldOID = 0"), [Is].EqualTo(2))
+                Assert.That(Program.Count("tblListContent WHERE fldItem <> 'Mail' AND fldOID = 0"), [Is].EqualTo(2))
             End Sub)
         Assert.That(locked, "notice shown")
         Assert.That(notice, [Is].EqualTo(Program.Text("msgInf_DBLocked").Replace("XXXX", "myTime")))
@@ -94,20 +85,23 @@ Public Class ExchangeTests
             Sub(main)
                 Sync({"Home", "Groceries", "Milk"}, {"Office", "Projects", "Report"}, {"Office", "Projects", "Call"})
                 Sync({"Office", "Projects", "Mail"}, {"Office", "Groceries", "Paper"})
-                Assert.That(Count("tblCategory"), [Is].EqualTo(2))
-                Assert.That(Count("tblLists WHERE fldCat = 'Home'"), [Is].EqualTo(1))
-                Assert.That(Count("tblLists WHERE fldCat = 'Office'"), [Is].EqualTo(2))
-                Assert.That(Count("tblListContent"), [Is].EqualTo(5))
+                Assert.That(Program.Count("tblCategory"), [Is].EqualTo(2))
+                Assert.That(Program.Count("tblLists WHERE fldCat = 'Home'"), [Is].EqualTo(1))
+                Assert.That(Program.Count("tblLists WHERE fldCat = 'Office'"), [Is].EqualTo(2))
+                Assert.That(Program.Count("tblListContent"), [Is].EqualTo(5))
             End Sub)
     End Sub
 
-    <Test> Public Sub TheImportKeepsTheDatesAndATaskWithoutDueDateFallsDueAtItsStart()
+    <Test> Public Sub TheImportKeepsTheDatesDoneItemsGetTheirFinishAndATaskWithoutDueDateFallsDueAtItsStart()
         Dim task As Task = Nothing
         Program.Run(
             Sub(main)
                 Sync({"Home", "Groceries", "Milk", #12/16/2026#, #12/18/2026#},
                      {"Home", "Groceries", "Bread"},
-                     {"Home", "Groceries", "Eggs", #12/17/2026#, Nothing, True})
+                     {"Home", "Groceries", "Eggs", #12/17/2026#, Nothing, True},
+                     {"Home", "Groceries", "Tea", Nothing, Nothing, Nothing, True})
+                Assert.That(Program.Scalar("SELECT fldBilled FROM tblListContent WHERE fldItem = 'Tea'"), [Is].True)
+                Assert.That(Program.Scalar("SELECT fldFinish FROM tblListContent WHERE fldItem = 'Tea'"), [Is].EqualTo(Now).Within(TimeSpan.FromMinutes(1)))
                 Assert.That(Program.Scalar("SELECT fldInsert FROM tblListContent WHERE fldItem = 'Milk'"), [Is].EqualTo(#12/16/2026#))
                 Assert.That(Program.Scalar("SELECT fldEnds FROM tblListContent WHERE fldItem = 'Milk'"), [Is].EqualTo(#12/18/2026#))
                 Assert.That(Program.Scalar("SELECT fldInsert FROM tblListContent WHERE fldItem = 'Bread'"), [Is].EqualTo(NoDate))

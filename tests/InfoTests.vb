@@ -4,25 +4,15 @@ Imports Resco.Controls
 Public Class InfoTests
     ''' <summary>A kept database: folder Home with a list holding the given number of items.</summary>
     Private Shared Sub Prepare(ByVal items As Integer)
-        Program.Reset()
         modMain.wkOldFontSize = 0
-        Dim db As New int_pW_DatabaseHandling()
-        modMain.intConDatabase = db.conDatabase
-        Program.Execute("INSERT INTO tblCategory (fldCatName, fldDefault) VALUES ('Home', 1)")
-        Program.Execute("INSERT INTO tblLists (fldListName, fldCat) VALUES ('Groceries', 'Home')")
+        Dim sql As New List(Of String) From {
+            "INSERT INTO tblCategory (fldCatName, fldDefault) VALUES ('Home', 1)",
+            "INSERT INTO tblLists (fldListName, fldCat) VALUES ('Groceries', 'Home')"}
         For i As Integer = 1 To items
-            Program.Execute("INSERT INTO tblListContent (fldListName, fldCat, fldItem) VALUES ('Groceries', 'Home', @p0)", "Item " & i)
+            sql.Add("INSERT INTO tblListContent (fldListName, fldCat, fldItem) VALUES ('Groceries', 'Home', 'Item " & i & "')")
         Next
-        db.conDatabase.Close()
-        modMain.swFirstRun = False
+        Program.Seed(sql.ToArray)
     End Sub
-
-    Private Shared Function Reply(ByVal text As String) As Action(Of Form)
-        Return Sub(box)
-                   Assert.That(Program.MessageText(box), [Is].EqualTo(Program.Text(text)))
-                   Program.Answer(box, "OK")
-               End Sub
-    End Function
 
     Private Shared Function Key(ByVal info As Form) As Item
         Return CType(info, frm_Info).dtvLicenseKey.Items("dtvtxtLicenseKey")
@@ -31,21 +21,21 @@ Public Class InfoTests
     <Test> Public Sub InfoShowsTheUnregisteredStateAndRefusesAnyKeyUntilCancel()
         Prepare(1)
         Program.Run(
-            Sub(main) SettingsTests.Choose(modMain.frmMain.sysMenuExtras, 1),
+            Sub(main) Program.Choose(modMain.frmMain.sysMenuExtras, 1),
             Sub(info)
                 Dim f = CType(info, frm_Info)
                 Assert.That(f.lblLicenseInfo.Text, [Is].EqualTo(Program.Text("lbl_FillLicense")))
                 Assert.That(f.lblOwnerName.Text, [Is].EqualTo(Program.Text("msg_NoOwnerName")))
                 Assert.That(f.lblVersNr.Text, Does.Contain(modMain.GetVersion()))
                 Key(info).Text = "ABCD-1234-EFGH"
-                SettingsTests.Later(Sub() Program.Press(f.tbarMain, 1))
+                Program.Later(f, Sub() Program.Press(f.tbarMain, 1))
             End Sub,
-            Reply("msgErr_WrongLicense"),
+            Program.Reply("msgErr_WrongLicense", "OK"),
             Sub(info)
                 Key(info).Text = ""
-                SettingsTests.Later(Sub() Program.Press(CType(info, frm_Info).tbarMain, 1))
+                Program.Later(info, Sub() Program.Press(CType(info, frm_Info).tbarMain, 1))
             End Sub,
-            Reply("msgErr_NoLicenseKey"),
+            Program.Reply("msgErr_NoLicenseKey", "OK"),
             Sub(info) Program.Press(CType(info, frm_Info).tbarMain, 0),
             Sub(main) Assert.That(main, [Is].SameAs(modMain.frmMain)))
         Assert.That(modMain.License.REGISTERED, [Is].False)
@@ -55,7 +45,7 @@ Public Class InfoTests
         Prepare(7)
         Dim reason As CloseReason = CloseReason.None
         Program.Run(
-            Reply("msgInf_RegisteredDatabase"),
+            Program.Reply("msgInf_RegisteredDatabase", "OK"),
             Sub(info)
                 AddHandler modMain.frmMain.FormClosing, Sub(s, e) If reason = CloseReason.None Then reason = e.CloseReason
                 Program.Press(CType(info, frm_Info).tbarMain, 0)
@@ -67,7 +57,7 @@ Public Class InfoTests
         Prepare(1)
         Dim first() As String = New int_pW_LanguageText("CIHelp").getMessage("Help_MainList").Split("|"c)
         Program.Run(
-            Sub(main) SettingsTests.Later(Sub() Program.Press(modMain.frmMain.tbarMain, 2)),
+            Sub(main) Program.Later(main, Sub() Program.Press(modMain.frmMain.tbarMain, 2)),
             Sub(help)
                 Dim rows As RowCollection = CType(help, frm_Help).ladvHelp.DataRows
                 Assert.That(rows.Count, [Is].EqualTo(11))

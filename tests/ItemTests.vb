@@ -2,73 +2,11 @@ Imports Resco.Controls
 
 ''' <summary>Set-up and step helpers of ItemTests and FolderTests.</summary>
 Friend Module ItemSteps
-    Private failure As Exception
-
-    ''' <summary>A database as a later start finds it: the given rows put in by SQL.</summary>
-    Sub Seed(ByVal ParamArray sql() As String)
-        Program.Reset()
-        Dim db As New int_pW_DatabaseHandling()
-        modMain.intConDatabase = db.conDatabase
-        For Each s As String In sql
-            Program.Execute(s)
-        Next
-        db.conDatabase.Close()
-        modMain.swFirstRun = False
-    End Sub
-
-    ''' <summary>
-    ''' Program.Run, failing with what went wrong in an action run by Later first. A step that fails
-    ''' on a dialog cancels it, as the dialog's closing on OK could ask something and stop the steps.
-    ''' </summary>
-    Sub Start(ByVal ParamArray steps() As Action(Of Form))
-        failure = Nothing
-        Dim guarded(steps.Length - 1) As Action(Of Form)
-        For i As Integer = 0 To steps.Length - 1
-            Dim s As Action(Of Form) = steps(i)
-            guarded(i) = Sub(f)
-                             Try
-                                 s(f)
-                             Catch
-                                 If f.Modal Then f.DialogResult = DialogResult.Cancel
-                                 Throw
-                             End Try
-                         End Sub
-        Next
-        Try
-            Program.Run(guarded)
-        Catch ex As Exception
-            If failure Is Nothing Then Throw
-        End Try
-        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
-    End Sub
-
-    ''' <summary>
-    ''' Runs a tap or click that may open a dialog once the step has returned: Mono does not tick a
-    ''' timer again while its tick handler runs, so a dialog opened inside a step would stop the steps.
-    ''' </summary>
-    Sub Later(ByVal f As Form, ByVal action As Action)
-        f.BeginInvoke(New Action(Sub()
-                                     Try
-                                         action()
-                                     Catch ex As Exception
-                                         If failure Is Nothing Then failure = ex
-                                     End Try
-                                 End Sub))
-    End Sub
-
-    ''' <summary>Answers the message box on top after checking its text.</summary>
-    Function Says(ByVal id As String, ByVal answer As String) As Action(Of Form)
-        Return Sub(f)
-                   Assert.That(Program.MessageText(f), [Is].EqualTo(Program.Text(id)))
-                   Program.Answer(f, answer)
-               End Sub
-    End Function
-
     ''' <summary>A step on frm_Enter: the name typed (when given), then Save clicked.</summary>
     Function Saves(ByVal name As String) As Action(Of Form)
         Return Sub(f)
                    SetName(f, name)
-                   Later(f, Sub() CType(f, frm_Enter).cmdSave.PerformClick())
+                   Program.Later(f, Sub() CType(f, frm_Enter).cmdSave.PerformClick())
                End Sub
     End Function
 
@@ -76,7 +14,7 @@ Friend Module ItemSteps
     Function Presses(ByVal button As Integer, Optional ByVal name As String = Nothing) As Action(Of Form)
         Return Sub(f)
                    If name IsNot Nothing Then SetName(f, name)
-                   Later(f, Sub() Program.Press(CType(f, frm_Enter).tbarMain, button))
+                   Program.Later(f, Sub() Program.Press(CType(f, frm_Enter).tbarMain, button))
                End Sub
     End Function
 
@@ -147,146 +85,152 @@ End Module
 Public Class ItemTests
 
     <Test> Public Sub CellThreeOfAListAddsAnItemWithPriorityDatesStatusAndNote()
-        Seed(Shop())
+        Program.Seed(Shop())
         Dim values As New List(Of Object)
-        Start(Sub(m) Later(m, Sub() Program.Tap(Screen.ladvList, 0, 3)),
-              Sub(f)
-                  Dim e As frm_Enter = CType(f, frm_Enter)
-                  Assert.That(e.lblHeader_Edit.Text, [Is].EqualTo(Program.Text("lbl_Header_EditItem")))
-                  SetName(f, "Milk")
-                  e.cmdPriorHigh.PerformClick()
-                  CType(Dates(f)(2), ItemComboBox).SelectedIndex = 1
-                  Dates(f)("fldNote").Value = "Two bottles"
-                  NoTextErrors(f)
-                  Presses(1)(f)
-              End Sub,
-              Sub(m)
-                  For Each field As String In {"fldPriority", "fldInsert", "fldEnds", "fldBilled", "fldFinish", "fldNote", "fldOID"}
-                      values.Add(Program.Scalar("SELECT " & field & " FROM tblListContent WHERE fldItem = 'Milk' AND fldListName = 'Shopping' AND fldCat = 'Work'"))
-                  Next
-                  Assert.That(values, [Is].EqualTo(New Object() {2, #3/10/2026#, #3/20/2026#, True, Today, "Two bottles", 0}))
-                  Assert.That(Screen.ladvList.DataRows(0)(6), [Is].EqualTo("0 " & Program.Text("lbl_Open")))
-                  Assert.That(Screen.ladvList.DataRows(0)(7), [Is].EqualTo("1 " & Program.Text("lbl_SumCount")))
-              End Sub)
+        Program.Run(
+            Sub(m) Program.Later(m, Sub() Program.Tap(Screen.ladvList, 0, 3)),
+            Sub(f)
+                Dim e As frm_Enter = CType(f, frm_Enter)
+                Assert.That(e.lblHeader_Edit.Text, [Is].EqualTo(Program.Text("lbl_Header_EditItem")))
+                SetName(f, "Milk")
+                e.cmdPriorHigh.PerformClick()
+                CType(Dates(f)(2), ItemComboBox).SelectedIndex = 1
+                Dates(f)("fldNote").Value = "Two bottles"
+                NoTextErrors(f)
+                Presses(1)(f)
+            End Sub,
+            Sub(m)
+                For Each field As String In {"fldPriority", "fldInsert", "fldEnds", "fldBilled", "fldFinish", "fldNote", "fldOID"}
+                    values.Add(Program.Scalar("SELECT " & field & " FROM tblListContent WHERE fldItem = 'Milk' AND fldListName = 'Shopping' AND fldCat = 'Work'"))
+                Next
+                Assert.That(values, [Is].EqualTo(New Object() {2, #3/10/2026#, #3/20/2026#, True, Today, "Two bottles", 0}))
+                Assert.That(Screen.ladvList.DataRows(0)(6), [Is].EqualTo("0 " & Program.Text("lbl_Open")))
+                Assert.That(Screen.ladvList.DataRows(0)(7), [Is].EqualTo("1 " & Program.Text("lbl_SumCount")))
+            End Sub)
     End Sub
 
     <Test> Public Sub StartAndDueDatesFollowTheRulesAndTheStatusSetsOnlyTheFinishDate()
-        Seed(Shop())
-        Start(Sub(m) Later(m, Sub() Program.Tap(Screen.ladvList, 0, 3)),
-              Sub(f)
-                  Dim d As ItemCollection = Dates(f)
-                  Assert.That({d(0).Value, d(1).Value}, [Is].EqualTo({#3/10/2026#, #3/20/2026#}), "taken from the list")
-                  d(1).Value = #3/5/2026#
-                  Assert.That(d(0).Value, [Is].EqualTo(#3/5/2026#), "a due date before the start pulls the start back")
-                  d(0).Value = #3/8/2026#
-                  Assert.That(d(1).Value, [Is].EqualTo(#3/8/2026#), "a start after the due date pushes the due date")
-                  d(0).Value = Nothing
-                  Assert.That(d(1).Value, [Is].EqualTo(ItemDateTime.NoneDateTime), "clearing one clears both")
-                  d(1).Value = #3/12/2026#
-                  Assert.That(d(0).Value, [Is].EqualTo(#3/12/2026#), "a date set alone is copied across")
-                  CType(d(2), ItemComboBox).SelectedIndex = 1
-                  Assert.That(d(3).Value, [Is].EqualTo(Today))
-                  CType(d(2), ItemComboBox).SelectedIndex = 0
-                  Assert.That({d(0).Value, d(1).Value, d(3).Value}, [Is].EqualTo({#3/12/2026#, #3/12/2026#, ItemDateTime.NoneDateTime}))
-                  Presses(0)(f)
-              End Sub)
+        Program.Seed(Shop())
+        Program.Run(
+            Sub(m) Program.Later(m, Sub() Program.Tap(Screen.ladvList, 0, 3)),
+            Sub(f)
+                Dim d As ItemCollection = Dates(f)
+                Assert.That({d(0).Value, d(1).Value}, [Is].EqualTo({#3/10/2026#, #3/20/2026#}), "taken from the list")
+                d(1).Value = #3/5/2026#
+                Assert.That(d(0).Value, [Is].EqualTo(#3/5/2026#), "a due date before the start pulls the start back")
+                d(0).Value = #3/8/2026#
+                Assert.That(d(1).Value, [Is].EqualTo(#3/8/2026#), "a start after the due date pushes the due date")
+                d(0).Value = Nothing
+                Assert.That(d(1).Value, [Is].EqualTo(ItemDateTime.NoneDateTime), "clearing one clears both")
+                d(1).Value = #3/12/2026#
+                Assert.That(d(0).Value, [Is].EqualTo(#3/12/2026#), "a date set alone is copied across")
+                CType(d(2), ItemComboBox).SelectedIndex = 1
+                Assert.That(d(3).Value, [Is].EqualTo(Today))
+                CType(d(2), ItemComboBox).SelectedIndex = 0
+                Assert.That({d(0).Value, d(1).Value, d(3).Value}, [Is].EqualTo({#3/12/2026#, #3/12/2026#, ItemDateTime.NoneDateTime}))
+                Presses(0)(f)
+            End Sub)
     End Sub
 
     <Test> Public Sub AnItemNameTakenInTheListIsRefusedWhenAddingAndWhenRenaming()
-        Seed(Shop("Milk", "Bread"))
-        Start(Sub(m) Later(m, Sub() Program.Tap(Screen.ladvList, 0, 3)),
-              Saves("milk"),
-              Says("msgErr_ToDoExists", "OK"),
-              Presses(0),
-              Sub(m)
-                  Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent"), [Is].EqualTo(2))
-                  Program.Tap(Screen.ladvList, 0, 0)
-                  Later(m, Sub() Program.Tap(Screen.ladvList, RowOf(Screen.ladvList, "Bread"), 2))
-              End Sub,
-              Presses(1, "MILK"),
-              Says("msgErr_ToDoExists", "OK"),
-              Presses(0),
-              Sub(m) Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent WHERE fldItem = 'Bread'"), [Is].EqualTo(1)))
+        Program.Seed(Shop("Milk", "Bread"))
+        Program.Run(
+            Sub(m) Program.Later(m, Sub() Program.Tap(Screen.ladvList, 0, 3)),
+            Saves("milk"),
+            Program.Reply("msgErr_ToDoExists", "OK"),
+            Presses(0),
+            Sub(m)
+                Assert.That(Program.Count("tblListContent"), [Is].EqualTo(2))
+                Program.Tap(Screen.ladvList, 0, 0)
+                Program.Later(m, Sub() Program.Tap(Screen.ladvList, RowOf(Screen.ladvList, "Bread"), 2))
+            End Sub,
+            Presses(1, "MILK"),
+            Program.Reply("msgErr_ToDoExists", "OK"),
+            Presses(0),
+            Sub(m) Assert.That(Program.Count("tblListContent WHERE fldItem = 'Bread'"), [Is].EqualTo(1)))
     End Sub
 
     <Test> Public Sub UnregisteredTheThirdItemWarnsAndAFourthIsRefusedEverywhere()
-        Seed(Shop("Milk", "Bread"))
-        Start(Sub(m) Later(m, Sub() Program.Tap(Screen.ladvList, 0, 3)),
-              Saves("Eggs"),
-              Says("msgInf_LastMaxItems", "OK"),
-              Saves("Butter"),
-              Says("msgInf_MaxItems", "OK"),
-              Presses(1, ""),
-              Sub(m) Later(m, Sub() Program.Tap(Screen.ladvList, 0, 3)),
-              Says("msgInf_MaxItems", "OK"),
-              Sub(m)
-                  Program.Tap(Screen.ladvList, 0, 2)
-                  Later(m, Sub() Screen.cmdChoiceNew.PerformClick())
-              End Sub,
-              Says("msgInf_MaxItems", "OK"),
-              Sub(m) Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent"), [Is].EqualTo(3)))
+        Program.Seed(Shop("Milk", "Bread"))
+        Program.Run(
+            Sub(m) Program.Later(m, Sub() Program.Tap(Screen.ladvList, 0, 3)),
+            Saves("Eggs"),
+            Program.Reply("msgInf_LastMaxItems", "OK"),
+            Saves("Butter"),
+            Program.Reply("msgInf_MaxItems", "OK"),
+            Presses(1, ""),
+            Sub(m) Program.Later(m, Sub() Program.Tap(Screen.ladvList, 0, 3)),
+            Program.Reply("msgInf_MaxItems", "OK"),
+            Sub(m)
+                Program.Tap(Screen.ladvList, 0, 2)
+                Program.Later(m, Sub() Screen.cmdChoiceNew.PerformClick())
+            End Sub,
+            Program.Reply("msgInf_MaxItems", "OK"),
+            Sub(m) Assert.That(Program.Count("tblListContent"), [Is].EqualTo(3)))
     End Sub
 
     <Test> Public Sub ItemRowsUnderAListAreTickedDoneAndBackEditedAndDeleted()
-        Seed(Shop("Milk", "Bread"))
+        Program.Seed(Shop("Milk", "Bread"))
         Dim list As AdvancedList = Nothing
-        Start(Sub(m)
-                  list = Screen.ladvList
-                  Program.Tap(list, 0, 0)
-                  Dim bread As Row = list.DataRows(RowOf(list, "Bread"))
-                  Program.Tap(list, RowOf(list, "Bread"), 0)
-                  Assert.That(Program.Scalar("SELECT fldBilled FROM tblListContent WHERE fldItem = 'Bread'"), [Is].True)
-                  Assert.That(CDate(Program.Scalar("SELECT fldFinish FROM tblListContent WHERE fldItem = 'Bread'")).Date, [Is].EqualTo(Today))
-                  Assert.That(bread(8), [Is].EqualTo(Program.Text("lbl_FinishDate") & " " & Format(Today, modMain.intDateFormatShort)))
-                  Assert.That(list.DataRows(0)(6), [Is].EqualTo("1 " & Program.Text("lbl_Open")))
-                  Program.Tap(list, RowOf(list, "Bread"), 0)
-                  Assert.That(Program.Scalar("SELECT fldBilled FROM tblListContent WHERE fldItem = 'Bread'"), [Is].False)
-                  Assert.That(bread(8), Does.StartWith(Program.Text("lbl_StartDate") & " " & Format(#3/10/2026#, modMain.intDateFormatShort)))
-                  Assert.That(list.DataRows(0)(6), [Is].EqualTo("2 " & Program.Text("lbl_Open")))
-                  Later(m, Sub() Program.Tap(list, RowOf(list, "Bread"), 2))
-              End Sub,
-              Sub(f)
-                  Assert.That(CType(f, frm_Enter).detViewInsEdit.Items(0).Value, [Is].EqualTo("Bread"))
-                  Presses(1, "Rye bread")(f)
-              End Sub,
-              Sub(m)
-                  Assert.That(RowOf(list, "Rye bread"), [Is].GreaterThan(0))
-                  Later(m, Sub() Program.Tap(list, RowOf(list, "Milk"), 3))
-              End Sub,
-              Says("msgQ_DelToDo", "Yes"),
-              Sub(m)
-                  Assert.That(Program.Scalar("SELECT group_concat(fldItem) FROM tblListContent"), [Is].EqualTo("Rye bread"))
-                  Assert.That({RowOf(list, "Milk"), list.DataRows.Count}, [Is].EqualTo({-1, 2}))
-                  Assert.That(list.DataRows(0)(7), [Is].EqualTo("1 " & Program.Text("lbl_SumCount")))
-              End Sub)
+        Program.Run(
+            Sub(m)
+                list = Screen.ladvList
+                Program.Tap(list, 0, 0)
+                Dim bread As Row = list.DataRows(RowOf(list, "Bread"))
+                Program.Tap(list, RowOf(list, "Bread"), 0)
+                Assert.That(Program.Scalar("SELECT fldBilled FROM tblListContent WHERE fldItem = 'Bread'"), [Is].True)
+                Assert.That(CDate(Program.Scalar("SELECT fldFinish FROM tblListContent WHERE fldItem = 'Bread'")).Date, [Is].EqualTo(Today))
+                Assert.That(bread(8), [Is].EqualTo(Program.Text("lbl_FinishDate") & " " & Format(Today, modMain.intDateFormatShort)))
+                Assert.That(list.DataRows(0)(6), [Is].EqualTo("1 " & Program.Text("lbl_Open")))
+                Program.Tap(list, RowOf(list, "Bread"), 0)
+                Assert.That(Program.Scalar("SELECT fldBilled FROM tblListContent WHERE fldItem = 'Bread'"), [Is].False)
+                Assert.That(bread(8), Does.StartWith(Program.Text("lbl_StartDate") & " " & Format(#3/10/2026#, modMain.intDateFormatShort)))
+                Assert.That(list.DataRows(0)(6), [Is].EqualTo("2 " & Program.Text("lbl_Open")))
+                Program.Later(m, Sub() Program.Tap(list, RowOf(list, "Bread"), 2))
+            End Sub,
+            Sub(f)
+                Assert.That(CType(f, frm_Enter).detViewInsEdit.Items(0).Value, [Is].EqualTo("Bread"))
+                Presses(1, "Rye bread")(f)
+            End Sub,
+            Sub(m)
+                Assert.That(RowOf(list, "Rye bread"), [Is].GreaterThan(0))
+                Program.Later(m, Sub() Program.Tap(list, RowOf(list, "Milk"), 3))
+            End Sub,
+            Program.Reply("msgQ_DelToDo", "Yes"),
+            Sub(m)
+                Assert.That(Program.Scalar("SELECT group_concat(fldItem) FROM tblListContent"), [Is].EqualTo("Rye bread"))
+                Assert.That({RowOf(list, "Milk"), list.DataRows.Count}, [Is].EqualTo({-1, 2}))
+                Assert.That(list.DataRows(0)(7), [Is].EqualTo("1 " & Program.Text("lbl_SumCount")))
+            End Sub)
     End Sub
 
     <Test> Public Sub TheToDoScreenHidesCompletedItemsTogglesDoneAndDetailsAddsAndGoesBack()
-        Seed(FolderRow, ListRow, ItemRow("Bread"), ItemRow("Milk", 1), "UPDATE tblConfigs SET fldAdd3 = '01'")
-        Start(Sub(m)
-                  Program.Tap(Screen.ladvList, 0, 2)
-                  Dim rows As RowCollection = Screen.ladvList.DataRows
-                  Assert.That(Screen.lblHeader.Text, [Is].EqualTo(Program.Text("lbl_Header_List") & "Shopping"))
-                  Assert.That({rows.Count, rows(0)(1)}, [Is].EqualTo({1, "Bread"}), "completed hidden")
-                  Program.Tap(Screen.ladvList, 0, 0)
-                  Assert.That(Program.Scalar("SELECT fldBilled FROM tblListContent WHERE fldItem = 'Bread'"), [Is].True)
-                  Assert.That(rows(0)(5), Does.EndWith(Format(Today, modMain.intDateFormatShort)))
-                  Program.Tap(Screen.ladvList, 0, 0)
-                  Assert.That(Program.Scalar("SELECT fldBilled FROM tblListContent WHERE fldItem = 'Bread'"), [Is].False)
-                  Program.Tap(Screen.ladvList, 0, 2)
-                  Assert.That(rows(0).CurrentTemplateIndex, [Is].EqualTo(4), "details on")
-                  NoTextErrors(m)
-                  Program.Tap(Screen.ladvList, 0, 2)
-                  Assert.That(rows(0).CurrentTemplateIndex, [Is].EqualTo(3), "details off")
-                  Later(m, Sub() Screen.cmdChoiceNew.PerformClick())
-              End Sub,
-              Presses(1, "Juice"),
-              Says("msgInf_LastMaxItems", "OK"),
-              Sub(m)
-                  Assert.That(RowOf(Screen.ladvList, "Juice"), [Is].EqualTo(1))
-                  Screen.cmdChoiceBack.PerformClick()
-                  Assert.That(Screen.pnlMenu.Visible And Not Screen.pnlChoiceMenu.Visible)
-                  Assert.That(Screen.ladvList.DataRows(0)(7), [Is].EqualTo("3 " & Program.Text("lbl_SumCount")))
-              End Sub)
+        Program.Seed(FolderRow, ListRow, ItemRow("Bread"), ItemRow("Milk", 1), "UPDATE tblConfigs SET fldAdd3 = '01'")
+        Program.Run(
+            Sub(m)
+                Program.Tap(Screen.ladvList, 0, 2)
+                Dim rows As RowCollection = Screen.ladvList.DataRows
+                Assert.That(Screen.lblHeader.Text, [Is].EqualTo(Program.Text("lbl_Header_List") & "Shopping"))
+                Assert.That({rows.Count, rows(0)(1)}, [Is].EqualTo({1, "Bread"}), "completed hidden")
+                Program.Tap(Screen.ladvList, 0, 0)
+                Assert.That(Program.Scalar("SELECT fldBilled FROM tblListContent WHERE fldItem = 'Bread'"), [Is].True)
+                Assert.That(rows(0)(5), Does.EndWith(Format(Today, modMain.intDateFormatShort)))
+                Program.Tap(Screen.ladvList, 0, 0)
+                Assert.That(Program.Scalar("SELECT fldBilled FROM tblListContent WHERE fldItem = 'Bread'"), [Is].False)
+                Program.Tap(Screen.ladvList, 0, 2)
+                Assert.That(rows(0).CurrentTemplateIndex, [Is].EqualTo(4), "details on")
+                NoTextErrors(m)
+                Program.Tap(Screen.ladvList, 0, 2)
+                Assert.That(rows(0).CurrentTemplateIndex, [Is].EqualTo(3), "details off")
+                Program.Later(m, Sub() Screen.cmdChoiceNew.PerformClick())
+            End Sub,
+            Presses(1, "Juice"),
+            Program.Reply("msgInf_LastMaxItems", "OK"),
+            Sub(m)
+                Assert.That(RowOf(Screen.ladvList, "Juice"), [Is].EqualTo(1))
+                Screen.cmdChoiceBack.PerformClick()
+                Assert.That(Screen.pnlMenu.Visible And Not Screen.pnlChoiceMenu.Visible)
+                Assert.That(Screen.ladvList.DataRows(0)(7), [Is].EqualTo("3 " & Program.Text("lbl_SumCount")))
+            End Sub)
     End Sub
 End Class

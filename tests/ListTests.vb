@@ -6,10 +6,7 @@ Public Class ListTests
     ''' <summary>Folders Work (default) and Home; Work holds Hardware (high) and Groceries (Milk open,
     ''' Bread done); Home holds a Groceries list of its own with Rake.</summary>
     Private Shared Sub Setup(ByVal ParamArray sql() As String)
-        Program.Reset()
-        Dim db As New int_pW_DatabaseHandling()
-        modMain.intConDatabase = db.conDatabase
-        For Each s As String In New String() {
+        Program.Seed(New String() {
                 "INSERT INTO tblCategory (fldCatName, fldDefault) VALUES ('Work', 1)",
                 "INSERT INTO tblCategory (fldCatName) VALUES ('Home')",
                 "INSERT INTO tblLists (fldListName, fldCat, fldPriority) VALUES ('Hardware', 'Work', 2)",
@@ -17,11 +14,7 @@ Public Class ListTests
                 "INSERT INTO tblLists (fldListName, fldCat) VALUES ('Groceries', 'Home')",
                 "INSERT INTO tblListContent (fldListName, fldCat, fldItem) VALUES ('Groceries', 'Work', 'Milk')",
                 "INSERT INTO tblListContent (fldListName, fldCat, fldItem, fldBilled) VALUES ('Groceries', 'Work', 'Bread', 1)",
-                "INSERT INTO tblListContent (fldListName, fldCat, fldItem) VALUES ('Groceries', 'Home', 'Rake')"}.Concat(sql)
-            Program.Execute(s)
-        Next
-        db.conDatabase.Close()
-        modMain.swFirstRun = False
+                "INSERT INTO tblListContent (fldListName, fldCat, fldItem) VALUES ('Groceries', 'Home', 'Rake')"}.Concat(sql).ToArray)
     End Sub
 
     Private Shared ReadOnly Property Main As frm_Main
@@ -29,53 +22,6 @@ Public Class ListTests
             Return modMain.frmMain
         End Get
     End Property
-
-    Private Shared Function Names(ByVal list As AdvancedList) As String
-        Dim all As New List(Of String)
-        For Each r As Row In list.DataRows
-            all.Add(CStr(r(1)) & If(r.CurrentTemplateIndex = 2, "*", ""))
-        Next
-        Return String.Join(",", all)
-    End Function
-
-    Private Shared Function Count(ByVal where As String) As Integer
-        Return CInt(Program.Scalar("SELECT COUNT(*) FROM " & where))
-    End Function
-
-    ''' <summary>
-    ''' A click that opens a dialog or message box, made from the message loop after the step: Mono
-    ''' does not fire a timer again while its own tick runs, so the next step can run on that dialog
-    ''' only when the step has returned.
-    ''' </summary>
-    Friend Shared Sub Later(ByVal f As Form, ByVal click As Action)
-        f.BeginInvoke(New Action(Sub()
-                                     Try
-                                         click()
-                                     Catch ex As Exception
-                                         If laterFailure Is Nothing Then laterFailure = ex
-                                     End Try
-                                 End Sub))
-    End Sub
-
-    Private Shared laterFailure As Exception
-
-    ''' <summary>Program.Run, failing with what a click made Later threw.</summary>
-    Friend Shared Sub Run(ByVal ParamArray steps() As Action(Of Form))
-        laterFailure = Nothing
-        Try
-            Program.Run(steps)
-        Finally
-            If laterFailure IsNot Nothing Then Throw New Exception(laterFailure.Message, laterFailure)
-        End Try
-    End Sub
-
-    ''' <summary>A step that checks a message box's text and clicks one of its buttons.</summary>
-    Friend Shared Function Reply(ByVal text As String, ByVal button As String) As Action(Of Form)
-        Return Sub(box)
-                   Assert.That(Program.MessageText(box), [Is].EqualTo(Program.Text(text)))
-                   Program.Answer(box, button)
-               End Sub
-    End Function
 
     ''' <summary>No text on the form, in its lists' rows or in its detail views is a language error.</summary>
     Friend Shared Sub AssertTexts(ByVal c As Control)
@@ -93,27 +39,29 @@ Public Class ListTests
 
     <Test> Public Sub ListsScreenCountsEachListAndATapExpandsAndCollapsesIt()
         Setup()
-        Run(Sub(f)
+        Program.Run(
+            Sub(f)
                 Dim list As AdvancedList = Main.ladvList
-                Assert.That(Names(list), [Is].EqualTo("Hardware,Groceries"))
+                Assert.That(Program.Names(list), [Is].EqualTo("Hardware,Groceries"))
                 Assert.That(list.DataRows(1)(6), [Is].EqualTo("1 " & Program.Text("lbl_Open")))
                 Assert.That(list.DataRows(1)(7), [Is].EqualTo("2 " & Program.Text("lbl_SumCount")))
                 Program.Tap(list, 1, 1)
-                Assert.That(Names(list), [Is].EqualTo("Hardware,Groceries,Bread*,Milk*"))
+                Assert.That(Program.Names(list), [Is].EqualTo("Hardware,Groceries,Bread*,Milk*"))
                 Assert.That(list.SelectedRow, [Is].SameAs(list.DataRows(1)))
                 Program.Tap(list, 0, 1)
-                Assert.That(Names(list), [Is].EqualTo("Hardware,Groceries"))
+                Assert.That(Program.Names(list), [Is].EqualTo("Hardware,Groceries"))
                 Assert.That(list.SelectedRow, [Is].SameAs(list.DataRows(0)))
                 Program.Tap(list, 1, 1)
                 Program.Tap(list, 1, 1)
-                Assert.That(Names(list), [Is].EqualTo("Hardware,Groceries"))
+                Assert.That(Program.Names(list), [Is].EqualTo("Hardware,Groceries"))
                 Assert.That(list.SelectedRow, [Is].Null)
             End Sub)
     End Sub
 
     <Test> Public Sub AddListsSavesSeveralIntoTheChosenFolderAndOkCommitsThem()
         Setup()
-        Run(Sub(f) Later(f, Sub() Main.cmdAddList.PerformClick()),
+        Program.Run(
+            Sub(f) Program.Later(f, Sub() Main.cmdAddList.PerformClick()),
             Sub(dialog)
                 Dim d = CType(dialog, frm_Enter)
                 d.detViewInsEdit.Items(0).Value = "Tools"
@@ -128,39 +76,41 @@ Public Class ListTests
                 Program.Press(d.tbarMain, 1)
             End Sub,
             Sub(f)
-                Assert.That(Names(Main.ladvList), [Is].EqualTo("Hardware,Groceries,Tools"))
-                Assert.That(Count("tblLists WHERE fldListName = 'Tools' AND fldCat = 'Work' AND fldPriority = 1"), [Is].EqualTo(1))
-                Assert.That(Count("tblLists WHERE fldListName IN ('Seeds', 'Plants') AND fldCat = 'Home' AND fldPriority = 2"), [Is].EqualTo(2))
+                Assert.That(Program.Names(Main.ladvList), [Is].EqualTo("Hardware,Groceries,Tools"))
+                Assert.That(Program.Count("tblLists WHERE fldListName = 'Tools' AND fldCat = 'Work' AND fldPriority = 1"), [Is].EqualTo(1))
+                Assert.That(Program.Count("tblLists WHERE fldListName IN ('Seeds', 'Plants') AND fldCat = 'Home' AND fldPriority = 2"), [Is].EqualTo(2))
             End Sub)
     End Sub
 
     <Test> Public Sub AddListRefusesADuplicateAndBackRollsTheDialogsEntriesBack()
         Setup("UPDATE tblConfigs SET fldAutoTask = 1")
-        Run(Sub(f) Later(f, Sub() Main.cmdAddList.PerformClick()),
+        Program.Run(
+            Sub(f) Program.Later(f, Sub() Main.cmdAddList.PerformClick()),
             Sub(dialog)
                 Dim d = CType(dialog, frm_Enter)
                 d.detViewInsEdit.Items(0).Value = "Groceries"
-                Later(d, Sub() d.cmdSave.PerformClick())
+                Program.Later(d, Sub() d.cmdSave.PerformClick())
             End Sub,
-            Reply("msgErr_ListExists", "OK"),
+            Program.Reply("msgErr_ListExists", "OK"),
             Sub(dialog)
                 Dim d = CType(dialog, frm_Enter)
                 Assert.That(d.advList.DataRows.Count, [Is].EqualTo(0))
                 d.detViewInsEdit.Items(0).Value = "Tools"
                 d.cmdSave.PerformClick()
-                Assert.That(Count("tblLists WHERE fldListName = 'Tools'"), [Is].EqualTo(1))
-                Later(d, Sub() Program.Press(d.tbarMain, 0))
+                Assert.That(Program.Count("tblLists WHERE fldListName = 'Tools'"), [Is].EqualTo(1))
+                Program.Later(d, Sub() Program.Press(d.tbarMain, 0))
             End Sub,
-            Reply("msgQ_AbortInsert", "Yes"),
+            Program.Reply("msgQ_AbortInsert", "Yes"),
             Sub(f)
-                Assert.That(Count("tblLists"), [Is].EqualTo(3))
-                Assert.That(Names(Main.ladvList), [Is].EqualTo("Hardware,Groceries"))
+                Assert.That(Program.Count("tblLists"), [Is].EqualTo(3))
+                Assert.That(Program.Names(Main.ladvList), [Is].EqualTo("Hardware,Groceries"))
             End Sub)
     End Sub
 
     <Test> Public Sub EditAListRenamesAndMovesItWithItsItems()
         Setup()
-        Run(Sub(f) Later(f, Sub() Program.Tap(Main.ladvList, 1, 4)),
+        Program.Run(
+            Sub(f) Program.Later(f, Sub() Program.Tap(Main.ladvList, 1, 4)),
             Sub(dialog)
                 Dim d = CType(dialog, frm_Enter)
                 Assert.That(d.detViewInsEdit.Items(0).Value, [Is].EqualTo("Groceries"))
@@ -172,11 +122,11 @@ Public Class ListTests
                 Program.Press(d.tbarMain, 1)
             End Sub,
             Sub(f)
-                Assert.That(Names(Main.ladvList), [Is].EqualTo("Hardware"))
-                Assert.That(Count("tblLists WHERE fldListName = 'Food' AND fldCat = 'Home' AND fldPriority = 2"), [Is].EqualTo(1))
+                Assert.That(Program.Names(Main.ladvList), [Is].EqualTo("Hardware"))
+                Assert.That(Program.Count("tblLists WHERE fldListName = 'Food' AND fldCat = 'Home' AND fldPriority = 2"), [Is].EqualTo(1))
                 Assert.That(Program.Scalar("SELECT fldEnds FROM tblLists WHERE fldListName = 'Food'"), [Is].EqualTo(New Date(2027, 1, 10)))
-                Assert.That(Count("tblListContent WHERE fldListName = 'Food' AND fldCat = 'Home'"), [Is].EqualTo(2))
-                Assert.That(Count("tblListContent WHERE fldListName = 'Groceries'"), [Is].EqualTo(1))
+                Assert.That(Program.Count("tblListContent WHERE fldListName = 'Food' AND fldCat = 'Home'"), [Is].EqualTo(2))
+                Assert.That(Program.Count("tblListContent WHERE fldListName = 'Groceries'"), [Is].EqualTo(1))
             End Sub)
     End Sub
 
@@ -185,20 +135,22 @@ Public Class ListTests
         Dim t As Task = New OutlookSession().Tasks.Items.AddNew()
         t.Subject = "Milk (Groceries)"
         t.Update()
-        Run(Sub(f) Later(f, Sub() Program.Tap(Main.ladvList, 1, 5)),
-            Reply("msgQ_DelList", "Yes"),
+        Program.Run(
+            Sub(f) Program.Later(f, Sub() Program.Tap(Main.ladvList, 1, 5)),
+            Program.Reply("msgQ_DelList", "Yes"),
             Sub(f)
-                Assert.That(Names(Main.ladvList), [Is].EqualTo("Hardware"))
-                Assert.That(Count("tblLists WHERE fldCat = 'Work'"), [Is].EqualTo(1))
-                Assert.That(Count("tblListContent WHERE fldCat = 'Work'"), [Is].EqualTo(0))
-                Assert.That(Count("tblListContent WHERE fldCat = 'Home'"), [Is].EqualTo(1))
+                Assert.That(Program.Names(Main.ladvList), [Is].EqualTo("Hardware"))
+                Assert.That(Program.Count("tblLists WHERE fldCat = 'Work'"), [Is].EqualTo(1))
+                Assert.That(Program.Count("tblListContent WHERE fldCat = 'Work'"), [Is].EqualTo(0))
+                Assert.That(Program.Count("tblListContent WHERE fldCat = 'Home'"), [Is].EqualTo(1))
                 Assert.That(New OutlookSession().Tasks.Items, [Is].Empty)
             End Sub)
     End Sub
 
     <Test> Public Sub ClosingFromFoldersOrToDoGoesBackToListsAndExitInTheFileMenuQuits()
         Setup()
-        Run(Sub(f)
+        Program.Run(
+            Sub(f)
                 Dim m As frm_Main = Main
                 m.cmdCategory.PerformClick()
                 Assert.That(m.pnlChoice.Visible)
@@ -220,14 +172,15 @@ Public Class ListTests
     <Test> Public Sub ListsScreenAndAddDialogPickPortraitSquareOrLandscapeLayout()
         Setup()
         Dim sizes = {New Size(240, 320), New Size(240, 210), New Size(320, 240)}
-        Run(Sub(f)
+        Program.Run(
+            Sub(f)
                 Dim widths As New List(Of String)
                 For Each s As Size In sizes
                     f.Size = s
                     widths.Add(String.Format("{0}x{1} {2}", Main.ladvList.Width, Main.ladvList.Height, Main.cmdAddList.Left))
                 Next
                 Assert.That(widths, [Is].EqualTo({"240x214 211", "240x134 211", "320x134 291"}))
-                Later(f, Sub() Main.cmdAddList.PerformClick())
+                Program.Later(f, Sub() Main.cmdAddList.PerformClick())
             End Sub,
             Sub(dialog)
                 Dim d = CType(dialog, frm_Enter)
@@ -244,7 +197,8 @@ Public Class ListTests
 
     <Test> Public Sub ScreensShowTheTextsOfTheLanguageFile()
         Setup()
-        Run(Sub(f)
+        Program.Run(
+            Sub(f)
                 Dim m As frm_Main = Main
                 Assert.That(m.cmdCategory.Text, [Is].EqualTo(Program.Text("cmd_Category")))
                 Assert.That(m.sysMenuData.Text, [Is].EqualTo(Program.Text("mnu_File")))
@@ -258,7 +212,7 @@ Public Class ListTests
                 Program.Tap(m.ladvList, 1, 2)
                 AssertTexts(m)
                 m.cmdChoiceBack.PerformClick()
-                Later(m, Sub() m.cmdAddList.PerformClick())
+                Program.Later(m, Sub() m.cmdAddList.PerformClick())
             End Sub,
             Sub(dialog)
                 CType(dialog, frm_Enter).cmdDetails.PerformClick()
@@ -266,7 +220,7 @@ Public Class ListTests
                 AssertTexts(dialog)
                 Program.Press(CType(dialog, frm_Enter).tbarMain, 0)
             End Sub,
-            Sub(f) Later(f, Sub() Program.Tap(Main.ladvList, 1, 4)),
+            Sub(f) Program.Later(f, Sub() Program.Tap(Main.ladvList, 1, 4)),
             Sub(dialog)
                 AssertTexts(dialog)
                 Program.Press(CType(dialog, frm_Enter).tbarMain, 0)

@@ -20,23 +20,30 @@ Public Module Program
     End Sub
 
     ''' <summary>
-    ''' Runs Sub Main; whenever only the main window is open, the next step runs; when all steps
-    ''' have run the main window is closed. A step that opens a modal dialog is followed by the
-    ''' dialog steps, which run while that dialog is open.
+    ''' Runs Sub Main; whenever a visible form is on top and no step is running on it, the next step
+    ''' runs with it; when all steps have run the forms left are closed. A step that opens a modal
+    ''' dialog (through Later) is followed by the dialog's steps, which run while that dialog is open.
+    ''' The first failure, of a step or of an action run by Later, ends the steps: the dialogs left are
+    ''' cancelled, the other forms closed, and Run fails with it.
     ''' </summary>
     Public Sub Run(ByVal ParamArray steps() As Action(Of Form))
-        Dim failure As Exception = Nothing
+        failure = Nothing
         Dim index As Integer = 0
         Dim busy As New Stack(Of Form)
-        Dim started As Date = Now
+        ' A hang (also one inside a tick, where no tick comes) ends the process.
+        Dim watchdog As New Threading.Timer(Sub(state) Environment.FailFast("steps did not finish; " & If(failure Is Nothing, "no step failed", failure.ToString)), Nothing, 90000, Threading.Timeout.Infinite)
         Dim timer As New Timer With {.Interval = 150}
         AddHandler timer.Tick,
             Sub()
-                If Now - started > TimeSpan.FromSeconds(90) Then Environment.FailFast("steps did not finish")
                 Dim top As Form = TopForm()
                 ' A step still running goes on only through a dialog that it opened.
                 If top Is Nothing OrElse busy.Contains(top) Then Return
-                If index >= steps.Length Then
+                If failure IsNot Nothing AndAlso top.Modal Then
+                    ' Closing a dialog (on OK) could ask something more, which would get no step.
+                    top.DialogResult = DialogResult.Cancel
+                    Return
+                End If
+                If index >= steps.Length OrElse failure IsNot Nothing Then
                     top.Close()
                     Return
                 End If
@@ -45,8 +52,7 @@ Public Module Program
                 Try
                     steps(index - 1)(top)
                 Catch ex As Exception
-                    If failure Is Nothing Then failure = ex
-                    index = steps.Length
+                    Fail(top, ex)
                 End Try
                 busy.Pop()
             End Sub
@@ -55,10 +61,52 @@ Public Module Program
             modMain.Main()
         Finally
             timer.Dispose()
+            watchdog.Dispose()
             EndProcess()
         End Try
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
         Assert.That(index, [Is].EqualTo(steps.Length), "steps run")
+    End Sub
+
+    Private failure As Exception
+
+    ''' <summary>Keeps the first failure of a run and cancels the dialog it happened on.</summary>
+    Private Sub Fail(ByVal f As Form, ByVal ex As Exception)
+        If failure Is Nothing Then failure = ex
+        If f.Modal Then f.DialogResult = DialogResult.Cancel
+    End Sub
+
+    ''' <summary>
+    ''' Runs a tap or click that may open a dialog once the step has returned: Mono does not tick a
+    ''' timer again while its own Tick handler runs, so a dialog opened inside a step would get no
+    ''' steps. The steps after this one run on that dialog. A failure ends the run as a step's does.
+    ''' </summary>
+    Public Sub Later(ByVal f As Form, ByVal action As Action)
+        f.BeginInvoke(New Action(Sub()
+                                     Try
+                                         action()
+                                     Catch ex As Exception
+                                         Fail(f, ex)
+                                     End Try
+                                 End Sub))
+    End Sub
+
+    ''' <summary>Opens a menu of the main window and taps one of its rows (Later).</summary>
+    Public Sub Choose(ByVal menu As MenuItem, ByVal row As Integer)
+        menu.PerformClick()
+        Later(modMain.frmMain, Sub() Tap(modMain.frmMain.advL_MenuSys, row, 1))
+    End Sub
+
+    ''' <summary>A database as a later start finds it: a first start's one with these rows put in by SQL.</summary>
+    Public Sub Seed(ByVal ParamArray sql() As String)
+        Reset()
+        Dim db As New int_pW_DatabaseHandling()
+        modMain.intConDatabase = db.conDatabase
+        For Each s As String In sql
+            Execute(s)
+        Next
+        db.conDatabase.Close()
+        modMain.swFirstRun = False
     End Sub
 
     ''' <summary>
@@ -101,6 +149,21 @@ Public Module Program
         Next
         cmd.ExecuteNonQuery()
     End Sub
+
+    ''' <summary>The number of rows of "table WHERE ...".</summary>
+    Public Function Count(ByVal where As String) As Integer
+        Return CInt(Scalar("SELECT COUNT(*) FROM " & where))
+    End Function
+
+    ''' <summary>The names (cell 1) of a list's rows joined by commas, item rows (template 2) marked *.</summary>
+    Public Function Names(ByVal list As Resco.Controls.AdvancedList) As String
+        Dim all As New List(Of String)
+        For Each r As Resco.Controls.Row In list.DataRows
+            all.Add(CStr(r(1)) & If(r.CurrentTemplateIndex = 2, "*", ""))
+        Next
+        Return String.Join(",", all)
+    End Function
+
     ''' <summary>The text of a message box, or Nothing when the form is none.</summary>
     Public Function MessageText(ByVal f As Form) As String
         Dim field As Reflection.FieldInfo = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
@@ -117,6 +180,14 @@ Public Module Program
         Next
         Throw New ArgumentException("no button " & buttonText & " on " & f.Text)
     End Sub
+
+    ''' <summary>A step that checks a message box's text (a language text's id) and clicks one of its buttons.</summary>
+    Public Function Reply(ByVal textId As String, ByVal button As String) As Action(Of Form)
+        Return Sub(box)
+                   Assert.That(MessageText(box), [Is].EqualTo(Text(textId)))
+                   Answer(box, button)
+               End Sub
+    End Function
 
     ''' <summary>A tap on a cell of a list's row: raises its CellClick as the control does.</summary>
     Public Sub Tap(ByVal list As Resco.Controls.AdvancedList, ByVal row As Integer, ByVal cell As Integer)

@@ -7,39 +7,15 @@ Public Class SettingsTests
 
     ''' <summary>A kept database (folder Home with one list) whose settings row differs from the one the tests choose.</summary>
     <SetUp> Public Sub Prepare()
-        Program.Reset()
         modMain.wkOldFontSize = 0 ' a new process starts with the designer's fonts
         colours = File.ReadAllText(Path.Combine(Program.Folder, "int_colorcfg.xml"))
-        Dim db As New int_pW_DatabaseHandling()
-        modMain.intConDatabase = db.conDatabase
-        Program.Execute("INSERT INTO tblCategory (fldCatName, fldDefault) VALUES ('Home', 1)")
-        Program.Execute("INSERT INTO tblLists (fldListName, fldCat) VALUES ('Groceries', 'Home')")
-        Program.Execute("UPDATE tblConfigs SET fldAutoTask = 0, fldDelItemByTask = 1, fldAdd1 = '1', fldAdd2 = '0', fldAdd3 = '10'")
-        db.conDatabase.Close()
-        modMain.swFirstRun = False
+        Program.Seed("INSERT INTO tblCategory (fldCatName, fldDefault) VALUES ('Home', 1)",
+                     "INSERT INTO tblLists (fldListName, fldCat) VALUES ('Groceries', 'Home')",
+                     "UPDATE tblConfigs SET fldAutoTask = 0, fldDelItemByTask = 1, fldAdd1 = '1', fldAdd2 = '0', fldAdd3 = '10'")
     End Sub
 
     <TearDown> Public Sub RestoreColours()
         File.WriteAllText(Path.Combine(Program.Folder, "int_colorcfg.xml"), colours)
-    End Sub
-
-    ''' <summary>
-    ''' Opens a menu of the main window and taps one of its rows, from a timer of its own: Mono
-    ''' fires no tick of Program.Run's timer while one of its ticks runs, so the dialog that the row
-    ''' opens gets its steps only if the step that opens it has returned.
-    ''' </summary>
-    Friend Shared Sub Choose(ByVal menu As MenuItem, ByVal row As Integer)
-        menu.PerformClick()
-        Later(Sub() Program.Tap(modMain.frmMain.advL_MenuSys, row, 1))
-    End Sub
-
-    Friend Shared Sub Later(ByVal action As Action)
-        Dim t As New Timer With {.Interval = 1}
-        AddHandler t.Tick, Sub()
-                               t.Stop()
-                               action()
-                           End Sub
-        t.Start()
     End Sub
 
     Private Shared Function Box(ByVal f As Form, ByVal name As String) As ItemCheckBox
@@ -68,7 +44,7 @@ Public Class SettingsTests
         Program.Run(
             Sub(main)
                 baseFont = ItemFont()
-                Choose(modMain.frmMain.sysMenuData, 0)
+                Program.Choose(modMain.frmMain.sysMenuData, 0)
             End Sub,
             Sub(dlg)
                 Assert.That(Box(dlg, "chbxShowDetails").Checked And Box(dlg, "chbxTaskCompletedExp").Checked And Not Box(dlg, "chbxTaskCompletedOV").Checked)
@@ -98,7 +74,7 @@ Public Class SettingsTests
         Program.Run(
             Sub(main)
                 before = Config()
-                Choose(modMain.frmMain.sysMenuData, 0)
+                Program.Choose(modMain.frmMain.sysMenuData, 0)
             End Sub,
             Sub(dlg)
                 ChangeAll(dlg)
@@ -117,7 +93,7 @@ Public Class SettingsTests
     <Test> Public Sub ColoursChosenInTheSelectorRecolourTheScreensAtOnceAndAfterARestart()
         Dim menu, button As Color
         Program.Run(
-            Sub(main) Choose(modMain.frmMain.sysMenuExtras, 0),
+            Sub(main) Program.Choose(modMain.frmMain.sysMenuExtras, 0),
             Sub(selector)
                 For Each c As Control In selector.Controls
                     ' the swatch beside each colour's name; a click on it picks its colour

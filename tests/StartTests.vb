@@ -12,7 +12,7 @@ Public Class StartTests
         Assert.That(modMain.swFirstRun)
         modMain.intConDatabase = db.conDatabase
         For Each table As String In {"tblListContent", "tblLists", "tblCategory", "tblExchange"}
-            Assert.That(Program.Scalar("SELECT COUNT(*) FROM " & table), [Is].EqualTo(0))
+            Assert.That(Program.Count(table), [Is].EqualTo(0))
         Next
         Assert.That(Program.Scalar("SELECT fldAdd1 FROM tblConfigs WHERE fldID = 0"), [Is].EqualTo("1"))
         Program.Execute("INSERT INTO tblCategory (fldCatName, fldDefault) VALUES ('Work', 1)")
@@ -30,22 +30,23 @@ Public Class StartTests
     End Sub
 
     <Test> Public Sub FirstStartRunsTheAssistantThenTheSettingsThenShowsTheListsOfItsFolder()
-        ListTests.Run(Sub(f)
-                          Assert.That(f, [Is].InstanceOf(Of frm_FirstSteps))
-                          For Each table As String In {"tblListContent", "tblLists", "tblCategory", "tblExchange", "tblConfigs"}
-                              Program.Scalar("SELECT COUNT(*) FROM " & table)
-                          Next
-                          ListTests.Later(f, Sub() Program.Press(CType(f, frm_FirstSteps).tbarMain, 0))
-                      End Sub,
-                      Sub(box) Program.Answer(box, "No"),
-                      Sub(settings)
-                          Assert.That(settings, [Is].InstanceOf(Of frm_Settings))
-                          Program.Press(CType(settings, frm_Settings).tbarMain, 1)
-                      End Sub,
-                      Sub(main)
-                          Assert.That(modMain.frmMain.lblHeader.Text, [Is].EqualTo(Program.Text("lbl_Header_Cat") & Program.Text("db_DemoCat")))
-                          Assert.That(modMain.frmMain.ladvList.DataRows(0)(1), [Is].EqualTo(Program.Text("db_DemoList")))
-                          Assert.That(Program.Scalar("SELECT fldItem FROM tblListContent"), [Is].EqualTo(Program.Text("db_DemoItem")))
-                      End Sub)
+        Program.Run(
+            Sub(f)
+                Assert.That(f, [Is].InstanceOf(Of frm_FirstSteps))
+                For Each table As String In {"tblListContent", "tblLists", "tblCategory", "tblExchange", "tblConfigs"}
+                    Program.Count(table)
+                Next
+                Program.Later(f, Sub() Program.Press(CType(f, frm_FirstSteps).tbarMain, 0))
+            End Sub,
+            Sub(box) Program.Answer(box, "No"),
+            Sub(settings)
+                Assert.That(settings, [Is].InstanceOf(Of frm_Settings))
+                Program.Press(CType(settings, frm_Settings).tbarMain, 1)
+            End Sub,
+            Sub(main)
+                Assert.That(modMain.frmMain.lblHeader.Text, [Is].EqualTo(Program.Text("lbl_Header_Cat") & Program.Text("db_DemoCat")))
+                Assert.That(modMain.frmMain.ladvList.DataRows(0)(1), [Is].EqualTo(Program.Text("db_DemoList")))
+                Assert.That(Program.Scalar("SELECT fldItem FROM tblListContent"), [Is].EqualTo(Program.Text("db_DemoItem")))
+            End Sub)
     End Sub
 End Class

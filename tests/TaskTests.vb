@@ -6,25 +6,21 @@ Public Class TaskTests
 
     ' A later start's database: folder Work (default, last shown) with list Shop holding the given
     ' open items (dated 3/1/2026, normal priority); the first `linked` of them linked to device
-    ' tasks made from them. config: settings as SQL SET assignments.
+    ' tasks made from them (ids 1, 2... of the emptied task store). config: settings as SQL SET assignments.
     Private Sub Prepare(ByVal config As String, ByVal linked As Integer, ByVal ParamArray items() As String)
-        Program.Reset()
-        Dim db As New int_pW_DatabaseHandling()
-        modMain.intConDatabase = db.conDatabase
-        Program.Execute("INSERT INTO tblCategory (fldCatName, fldDefault) VALUES ('Work', 1)")
-        Program.Execute("INSERT INTO tblLists (fldListName, fldCat) VALUES ('Shop', 'Work')")
+        Dim sql As New List(Of String) From {
+            "INSERT INTO tblCategory (fldCatName, fldDefault) VALUES ('Work', 1)",
+            "INSERT INTO tblLists (fldListName, fldCat) VALUES ('Shop', 'Work')"}
         For i As Integer = 0 To items.Length - 1
-            Dim id As Integer = 0
-            If i < linked Then
-                Dim t As New Task With {.Subject = items(i) & " (Shop)", .Categories = "Work", .StartDate = #3/1/2026#, .DueDate = #3/1/2026#}
-                t.Update()
-                id = t.ItemId.Value
-            End If
-            Program.Execute("INSERT INTO tblListContent (fldListName, fldCat, fldItem, fldInsert, fldEnds, fldFinish, fldOID, fldNote) VALUES ('Shop', 'Work', @p0, @p1, @p1, @p2, @p3, '')", items(i), #3/1/2026#, Data.SqlTypes.SqlDateTime.MinValue.Value, id)
+            sql.Add("INSERT INTO tblListContent (fldListName, fldCat, fldItem, fldInsert, fldEnds, fldFinish, fldOID, fldNote) VALUES ('Shop', 'Work', '" &
+                    items(i) & "', '2026-03-01 00:00:00', '2026-03-01 00:00:00', '1753-01-01 00:00:00', " & If(i < linked, i + 1, 0) & ", '')")
         Next
-        Program.Execute("UPDATE tblConfigs SET fldLastCatID = 'Work', " & config)
-        db.conDatabase.Close()
-        modMain.swFirstRun = False
+        sql.Add("UPDATE tblConfigs SET fldLastCatID = 'Work', " & config)
+        Program.Seed(sql.ToArray)
+        For i As Integer = 0 To linked - 1
+            Dim t As New Task With {.Subject = items(i) & " (Shop)", .Categories = "Work", .StartDate = #3/1/2026#, .DueDate = #3/1/2026#}
+            t.Update()
+        Next
     End Sub
 
     Private Function Tasks() As List(Of Task)
@@ -37,43 +33,6 @@ Public Class TaskTests
 
     Private Function Oid(ByVal item As String) As Object
         Return Program.Scalar("SELECT fldOID FROM tblListContent WHERE fldItem = @p0", item)
-    End Function
-
-    ' Mono fires no tick of a timer while its own tick runs, so Program.Run's steps stall in a
-    ' dialog that a step opens. This step runs opener; fresh timers run the inner steps on the
-    ' dialogs it opens meanwhile and close what is left open after them.
-    Private Function Opens(ByVal opener As Action(Of Form), ByVal ParamArray inner() As Action(Of Form)) As Action(Of Form)
-        Return Sub(f)
-                   Dim index As Integer = 0, failure As Exception = Nothing
-                   Dim t As New Timer With {.Interval = 150}
-                   AddHandler t.Tick, Sub()
-                                          Dim top As Form = Program.TopForm()
-                                          If top Is f OrElse top Is Nothing Then Return
-                                          If index >= inner.Length Then
-                                              top.Close()
-                                              Return
-                                          End If
-                                          index += 1
-                                          Try
-                                              inner(index - 1)(top)
-                                          Catch ex As Exception
-                                              failure = ex
-                                              index = inner.Length
-                                          End Try
-                                      End Sub
-                   t.Start()
-                   opener(f)
-                   t.Dispose()
-                   If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
-                   Assert.That(index, [Is].EqualTo(inner.Length), "dialog steps run")
-               End Sub
-    End Function
-
-    Private Function Answers(ByVal button As String, Optional ByVal seen As List(Of String) = Nothing) As Action(Of Form)
-        Return Sub(d)
-                   If seen IsNot Nothing Then seen.Add(Program.MessageText(d))
-                   Program.Answer(d, button)
-               End Sub
     End Function
 
     Private Function Store(ByVal subject As String, ByVal complete As Boolean) As Integer
@@ -95,9 +54,14 @@ Public Class TaskTests
         Program.Tap(modMain.frmMain.ladvList, 0, 1)
     End Sub
 
+    ' The steps after these run on the dialog that they open.
     Private Sub OpenTasksDialog(ByVal main As Form)
         Expand(main)
-        Program.Tap(modMain.frmMain.ladvList, 0, 8)
+        Program.Later(main, Sub() Program.Tap(modMain.frmMain.ladvList, 0, 8))
+    End Sub
+
+    Private Sub OpenTaskImport(ByVal main As Form)
+        Program.Later(main, Sub() Call New frm_TaskImport().ShowDialog())
     End Sub
 
     Private Function Tick(ByVal ParamArray states() As Boolean) As Action(Of Form)
@@ -110,70 +74,71 @@ Public Class TaskTests
                End Sub
     End Function
 
+    ' A step on the tasks dialog: it shows this many items; the header box is set to state, then OK.
+    Private Function TickAll(ByVal shown As Integer, ByVal state As CheckState) As Action(Of Form)
+        Return Sub(d)
+                   Dim f As frm_Task = CType(d, frm_Task)
+                   Assert.That(f.dtvItems.Items.Count, [Is].EqualTo(shown))
+                   CType(f.dtvListName.Items(0), Resco.Controls.ItemCheckBox).CheckState = state
+                   Program.Press(f.tbarMain, 1)
+               End Sub
+    End Function
+
     ' Job 10
     <Test> Public Sub TasksDialogLinksTickedItemsAndUnlinksUnticked()
         Prepare(Del, 0, "Apples", "Bread", "Milk")
-        Program.Run(Opens(AddressOf OpenTasksDialog, Tick(True, True, False)))
+        Program.Run(AddressOf OpenTasksDialog, Tick(True, True, False))
         Dim a As Integer = Oid("Apples"), b As Integer = Oid("Bread")
         Assert.That(a <> 0 And b <> 0 And a <> b And Oid("Milk") = 0)
         Assert.That(TaskOf(a).Subject, [Is].EqualTo("Apples (Shop)"))
         Assert.That(Tasks().Count, [Is].EqualTo(2))
-        Program.Run(Opens(AddressOf OpenTasksDialog, Tick(False, False, False)))
-        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent WHERE fldOID = 0"), [Is].EqualTo(3))
+        Program.Run(AddressOf OpenTasksDialog, Tick(False, False, False))
+        Assert.That(Program.Count("tblListContent WHERE fldOID = 0"), [Is].EqualTo(3))
         Assert.That(Tasks(), [Is].Empty)
     End Sub
 
     <Test> Public Sub TasksDialogHeaderBoxTicksAllAndExportSettingLeavesCompletedOut()
         Prepare(Unlink, 0, "Apples", "Bread", "Milk")
         Program.Run(Sub(m) Program.Execute("UPDATE tblListContent SET fldBilled = 1 WHERE fldItem = 'Milk'"),
-                    Opens(AddressOf OpenTasksDialog, Sub(d)
-                                                         Dim f As frm_Task = CType(d, frm_Task)
-                                                         Assert.That(f.dtvItems.Items.Count, [Is].EqualTo(3))
-                                                         CType(f.dtvListName.Items(0), Resco.Controls.ItemCheckBox).CheckState = CheckState.Checked
-                                                         Program.Press(f.tbarMain, 1)
-                                                     End Sub))
-        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent WHERE fldOID = 0"), [Is].EqualTo(0))
+                    AddressOf OpenTasksDialog, TickAll(3, CheckState.Checked))
+        Assert.That(Program.Count("tblListContent WHERE fldOID = 0"), [Is].EqualTo(0))
         Assert.That(TaskOf(Oid("Milk")).Complete)
         Program.Execute("UPDATE tblConfigs SET fldAdd3 = '1'")
-        Program.Run(Opens(AddressOf OpenTasksDialog, Sub(d)
-                                                         Dim f As frm_Task = CType(d, frm_Task)
-                                                         Assert.That(f.dtvItems.Items.Count, [Is].EqualTo(2))
-                                                         CType(f.dtvListName.Items(0), Resco.Controls.ItemCheckBox).CheckState = CheckState.Unchecked
-                                                         Program.Press(f.tbarMain, 1)
-                                                     End Sub))
-        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent WHERE fldOID = 0"), [Is].EqualTo(2))
+        Program.Run(AddressOf OpenTasksDialog, TickAll(2, CheckState.Unchecked))
+        Assert.That(Program.Count("tblListContent WHERE fldOID = 0"), [Is].EqualTo(2))
         Assert.That(Tasks().Count, [Is].EqualTo(1))
     End Sub
 
     ' Job 6, task part
     <Test> Public Sub NewItemGetsItsTaskEditingUpdatesItCancellingDeletesIt()
         Prepare(Unlink & ", fldAutoTask = 1", 0)
-        Program.Run(Opens(Sub(m) Program.Tap(modMain.frmMain.ladvList, 0, 3),
-                          Sub(d)
-                              Dim e As frm_Enter = CType(d, frm_Enter)
-                              e.detViewInsEdit.Items(0).Value = "Eggs"
-                              e.cmdPriorHigh.PerformClick()
-                              e.detViewInsEditDetails.Items(0).Value = #3/2/2026#
-                              e.detViewInsEditDetails.Items(1).Value = #3/5/2026#
-                              e.detViewInsEditDetails.Items("fldNote").Value = "free range"
-                              Program.Press(e.tbarMain, 1)
-                          End Sub),
+        Program.Run(Sub(m) Program.Later(m, Sub() Program.Tap(modMain.frmMain.ladvList, 0, 3)),
+                    Sub(d)
+                        Dim e As frm_Enter = CType(d, frm_Enter)
+                        e.detViewInsEdit.Items(0).Value = "Eggs"
+                        e.cmdPriorHigh.PerformClick()
+                        e.detViewInsEditDetails.Items(0).Value = #3/2/2026#
+                        e.detViewInsEditDetails.Items(1).Value = #3/5/2026#
+                        e.detViewInsEditDetails.Items("fldNote").Value = "free range"
+                        Program.Press(e.tbarMain, 1)
+                    End Sub,
                     AddressOf Expand,
-                    Opens(Sub(m) Program.Tap(modMain.frmMain.ladvList, 1, 2),
-                          Sub(d)
-                              Dim e As frm_Enter = CType(d, frm_Enter)
-                              CType(e.detViewInsEditDetails.Items(2), Resco.Controls.ItemComboBox).SelectedIndex = 1
-                              e.detViewInsEditDetails.Items("fldNote").Value = "brown"
-                              Program.Press(e.tbarMain, 1)
-                          End Sub),
-                    Opens(Sub(m) Program.Tap(modMain.frmMain.ladvList, 0, 3),
-                          Sub(d)
-                              Dim e As frm_Enter = CType(d, frm_Enter)
-                              e.detViewInsEdit.Items(0).Value = "Flour"
-                              e.cmdSave.PerformClick()
-                              Assert.That(Tasks().Count, [Is].EqualTo(2))
-                          End Sub,
-                          Opens(Sub(d) Program.Press(CType(d, frm_Enter).tbarMain, 0), Answers("Yes"))))
+                    Sub(m) Program.Later(m, Sub() Program.Tap(modMain.frmMain.ladvList, 1, 2)),
+                    Sub(d)
+                        Dim e As frm_Enter = CType(d, frm_Enter)
+                        CType(e.detViewInsEditDetails.Items(2), Resco.Controls.ItemComboBox).SelectedIndex = 1
+                        e.detViewInsEditDetails.Items("fldNote").Value = "brown"
+                        Program.Press(e.tbarMain, 1)
+                    End Sub,
+                    Sub(m) Program.Later(m, Sub() Program.Tap(modMain.frmMain.ladvList, 0, 3)),
+                    Sub(d)
+                        Dim e As frm_Enter = CType(d, frm_Enter)
+                        e.detViewInsEdit.Items(0).Value = "Flour"
+                        e.cmdSave.PerformClick()
+                        Assert.That(Tasks().Count, [Is].EqualTo(2))
+                        Program.Later(d, Sub() Program.Press(e.tbarMain, 0))
+                    End Sub,
+                    Sub(box) Program.Answer(box, "Yes"))
         Dim t As Task = TaskOf(Oid("Eggs"))
         Assert.That(t.Subject & "|" & t.Categories & "|" & t.Importance.ToString & "|" & t.StartDate & "|" & t.DueDate, [Is].EqualTo("Eggs (Shop)|Work|High|" & #3/2/2026# & "|" & #3/5/2026#))
         Assert.That(t.Body = "brown" And t.Complete)
@@ -186,40 +151,34 @@ Public Class TaskTests
         Prepare(Unlink, 1, "Apples")
         Dim call1 As Integer = Store("Call Bob", True)
         Store("Pay rent", False)
-        Dim seen As New List(Of String)
-        Program.Run(Opens(Sub(m)
-                              modMain.frmMain.sysMenuData.PerformClick()
-                              Program.Tap(modMain.frmMain.advL_MenuSys, 1, 1)
-                          End Sub, Answers("OK", seen)),
-                    Opens(Sub(m) Call New frm_TaskImport().ShowDialog(),
-                          Sub(d)
-                              Dim f As frm_TaskImport = CType(d, frm_TaskImport)
-                              Assert.That(f.dtvItems.Items.Count, [Is].EqualTo(2))
-                              CType(f.dtvItems.Items(0), Resco.Controls.ItemCheckBox).Checked = True
-                              f.cmdSave.PerformClick()
-                              Assert.That(f.dtvItems.Items.Count, [Is].EqualTo(1))
-                              Program.Press(f.tbarMain, 0)
-                          End Sub))
-        Assert.That(seen, [Is].EqualTo({Program.Text("msgInf_NoTasksImpInShareware")}))
+        Program.Run(Sub(m) Program.Choose(modMain.frmMain.sysMenuData, 1),
+                    Program.Reply("msgInf_NoTasksImpInShareware", "OK"),
+                    AddressOf OpenTaskImport,
+                    Sub(d)
+                        Dim f As frm_TaskImport = CType(d, frm_TaskImport)
+                        Assert.That(f.dtvItems.Items.Count, [Is].EqualTo(2))
+                        CType(f.dtvItems.Items(0), Resco.Controls.ItemCheckBox).Checked = True
+                        f.cmdSave.PerformClick()
+                        Assert.That(f.dtvItems.Items.Count, [Is].EqualTo(1))
+                        Program.Press(f.tbarMain, 0)
+                    End Sub)
         Assert.That(Program.Scalar("SELECT fldListName || fldCat || fldItem || fldPriority || fldBilled || fldNote FROM tblListContent WHERE fldOID = @p0", call1), [Is].EqualTo("ShopWorkCall Bob21note of Call Bob"))
         Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent WHERE fldOID = @p0 AND fldInsert = @p1 AND fldEnds = @p2 AND fldFinish = @p3", call1, #3/2/2026#, #3/6/2026#, TaskOf(call1).DateCompleted), [Is].EqualTo(1))
-        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent"), [Is].EqualTo(2))
+        Assert.That(Program.Count("tblListContent"), [Is].EqualTo(2))
     End Sub
 
     <Test> Public Sub TaskImportSaysWhenThereAreNoTasksOrNoLists()
         Prepare(Unlink, 0)
-        Dim seen As New List(Of String)
         Dim check As Action(Of Form) = Sub(d)
                                            Assert.That(CType(d, frm_TaskImport).cmdSave.Enabled, [Is].False)
                                            d.Close()
                                        End Sub
-        Program.Run(Opens(Sub(m) Call New frm_TaskImport().ShowDialog(), Answers("OK", seen), check),
+        Program.Run(AddressOf OpenTaskImport, Program.Reply("msgInf_NoTasksForImport", "OK"), check,
                     Sub(m)
                         Store("Call Bob", False)
                         Program.Execute("DELETE FROM tblLists")
                     End Sub,
-                    Opens(Sub(m) Call New frm_TaskImport().ShowDialog(), Answers("OK", seen), check))
-        Assert.That(seen, [Is].EqualTo({Program.Text("msgInf_NoTasksForImport"), Program.Text("msgInf_NoListForImport")}))
+                    AddressOf OpenTaskImport, Program.Reply("msgInf_NoListForImport", "OK"), check)
     End Sub
 
     ' Job 12
@@ -236,7 +195,7 @@ Public Class TaskTests
         Assert.That(Program.Scalar("SELECT fldBilled || fldNote || fldPriority FROM tblListContent WHERE fldOID = 1"), [Is].EqualTo("1ripe2"))
         Assert.That(Program.Scalar("SELECT fldEnds FROM tblListContent WHERE fldOID = 1"), [Is].EqualTo(#3/9/2026#))
         Assert.That(Program.Scalar("SELECT fldFinish FROM tblListContent WHERE fldOID = 1"), [Is].EqualTo(TaskOf(1).DateCompleted))
-        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent"), [Is].EqualTo(2))
+        Assert.That(Program.Count("tblListContent"), [Is].EqualTo(2))
     End Sub
 
     <Test> Public Sub MenuSyncShowsItsPanelAndUnlinksItemsOfDeletedTasksWhenSetSo()
@@ -257,8 +216,8 @@ Public Class TaskTests
                     End Sub)
         Assert.That(shown, "shown")
         Assert.That(modMain.frmMain.pnlSyncOut.Visible, [Is].False)
-        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent WHERE fldOID = 0"), [Is].EqualTo(1))
-        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent"), [Is].EqualTo(2))
+        Assert.That(Program.Count("tblListContent WHERE fldOID = 0"), [Is].EqualTo(1))
+        Assert.That(Program.Count("tblListContent"), [Is].EqualTo(2))
     End Sub
 
     ' Job 13
@@ -275,7 +234,7 @@ Public Class TaskTests
                         Assert.That(Row("Bread"), [Is].Null)
                     End Sub)
         Assert.That(Program.Scalar("SELECT fldBilled || fldNote FROM tblListContent WHERE fldOID = 1"), [Is].EqualTo("1ripe"))
-        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent"), [Is].EqualTo(1))
+        Assert.That(Program.Count("tblListContent"), [Is].EqualTo(1))
     End Sub
 
     <Test> Public Sub OwnTaskChangeIsSkippedOnceAndDeviceDeletionUnlinksWhenSetSo()
@@ -291,7 +250,7 @@ Public Class TaskTests
                         TaskOf(1).Delete()
                         Assert.That(Row("Apples")(5), [Is].EqualTo(0))
                     End Sub)
-        Assert.That(Program.Scalar("SELECT COUNT(*) FROM tblListContent WHERE fldOID = 0"), [Is].EqualTo(1))
+        Assert.That(Program.Count("tblListContent WHERE fldOID = 0"), [Is].EqualTo(1))
     End Sub
 
     ' Deleting a list or a folder deletes the tasks of its items.
@@ -302,12 +261,14 @@ Public Class TaskTests
                         Program.Execute("INSERT INTO tblLists (fldListName, fldCat) VALUES ('Trip', 'Home')")
                         Program.Execute("UPDATE tblListContent SET fldCat = 'Home', fldListName = 'Trip' WHERE fldItem <> 'Apples'")
                     End Sub,
-                    Opens(Sub(m) Program.Tap(modMain.frmMain.ladvList, 0, 5), Answers("Yes")),
+                    Sub(m) Program.Later(m, Sub() Program.Tap(modMain.frmMain.ladvList, 0, 5)),
+                    Sub(box) Program.Answer(box, "Yes"),
                     Sub(m)
                         Assert.That(Tasks().Count, [Is].EqualTo(2))
                         modMain.frmMain.cmdCategory.PerformClick()
                     End Sub,
-                    Opens(Sub(m) Program.Tap(modMain.frmMain.ladvChoice, 0, 4), Answers("Yes")))
+                    Sub(m) Program.Later(m, Sub() Program.Tap(modMain.frmMain.ladvChoice, 0, 4)),
+                    Sub(box) Program.Answer(box, "Yes"))
         Assert.That(Tasks(), [Is].Empty)
         Assert.That(Program.Scalar("SELECT (SELECT COUNT(*) FROM tblListContent) + (SELECT COUNT(*) FROM tblLists) + (SELECT COUNT(*) FROM tblCategory)"), [Is].EqualTo(1))
     End Sub
