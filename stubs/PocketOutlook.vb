@@ -17,30 +17,20 @@ Namespace InTheHand.WindowsMobile.PocketOutlook
     End Enum
 
     Public Class ItemId
-        Private ReadOnly mValue As Integer
         Public Sub New(ByVal value As Integer)
-            mValue = value
+            Me.Value = value
         End Sub
-        Public ReadOnly Property Value() As Integer
-            Get
-                Return mValue
-            End Get
-        End Property
+        Public ReadOnly Property Value As Integer
         Public Overrides Function ToString() As String
-            Return mValue.ToString()
+            Return Value.ToString()
         End Function
     End Class
 
     Public Class PimEventArgs : Inherits EventArgs
-        Private ReadOnly mOid As Integer
         Friend Sub New(ByVal oid As Integer)
-            mOid = oid
+            Me.Oid = oid
         End Sub
-        Public ReadOnly Property Oid() As Integer
-            Get
-                Return mOid
-            End Get
-        End Property
+        Public ReadOnly Property Oid As Integer
         Public ReadOnly Property Type() As ItemType
             Get
                 Return ItemType.Task
