@@ -181,10 +181,15 @@ Partial Public Class frm_Main
     End Sub
 
     Private Sub frm_Main_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.EnabledChanged
+        ' Mono's menu bar does not follow the form, so its items follow it here.
+        sysMenuData.Enabled = Me.Enabled
+        sysMenuExtras.Enabled = Me.Enabled
         If Me.Enabled = True Then
             'attach panel
             pnlDBLocked.Visible = False
-        Else
+        ElseIf intConDatabase.State = ConnectionState.Closed Then
+            ' Locked by the desktop sync, which closes the connection; an open dialog disables the
+            ' form too.
             'detach
             lblDBLocked.Text = int_pW_LanguageText.getMessage("msgInf_DBLocked").Replace("XXXX", "myTime")
             ' Fixed position and BringToFront so the notice covers the lists in every layout while

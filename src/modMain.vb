@@ -125,9 +125,10 @@ Public Module modMain
     ''' </summary>
     Public Sub MakeToolbar(ByVal tbar As ToolBar, ByVal type As tbarType)
         tbar.Buttons.Clear()
-        If tbar.Dock <> DockStyle.Bottom Then tbar.Parent.Height += tbar.Height ' below the content, as on the device
+        If tbar.Dock <> DockStyle.Bottom Then tbar.Parent.ClientSize += New Size(0, tbar.Height) ' below the content, as on the device
         tbar.Dock = DockStyle.Bottom
         tbar.BringToFront()
+        tbar.Parent.PerformLayout()
         tbar.ImageList = frmMain.lstimg16
         Dim images() As Integer
         If type = tbarType.choice Then

@@ -550,6 +550,9 @@ Namespace Resco.Controls
             If Place(ClientSize.Width) > ClientSize.Height Then Place(ClientSize.Width - SystemInformation.VerticalScrollBarWidth)
         End Sub
 
+        ' The lines start this far in; the designer places a view at x -6 to reach the form's edge.
+        Private Const LeftMargin As Integer = 6
+
         ''' <summary>Lays the lines out for width w and returns their total height.</summary>
         Private Function Place(w As Integer) As Integer
             Dim y = AutoScrollPosition.Y
@@ -559,13 +562,13 @@ Namespace Resco.Controls
                 it.Caption.Visible = showLabel
                 it.Editor.Visible = it.Visible
                 If Not it.Visible Then Continue For
-                Dim x = 0
+                Dim x = LeftMargin
                 If top Then
-                    it.Caption.SetBounds(0, y, w, it.LabelHeight)
+                    it.Caption.SetBounds(x, y, w - x, it.LabelHeight)
                     y += it.LabelHeight
                 ElseIf showLabel Then
-                    it.Caption.SetBounds(0, y, mLabelWidth, it.Height)
-                    x = mLabelWidth
+                    it.Caption.SetBounds(x, y, mLabelWidth, it.Height)
+                    x += mLabelWidth
                 End If
                 it.Editor.SetBounds(x, y, Math.Max(0, w - x), it.Height)
                 y += Math.Max(it.Height, it.Editor.Height)

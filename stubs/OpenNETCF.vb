@@ -34,6 +34,12 @@ Namespace OpenNETCF.Windows.Forms
                 MyBase.ImageAlign = CType(value, System.Drawing.ContentAlignment)
             End Set
         End Property
+
+        ' Raises Click also while the button is hidden, as the device's ButtonEx does; a WinForms
+        ' Button's PerformClick does nothing then.
+        Public Shadows Sub PerformClick()
+            OnClick(EventArgs.Empty)
+        End Sub
     End Class
 
     Public Enum GradiantDrawMode

@@ -113,4 +113,33 @@ Public Class ExchangeTests
         Assert.That(task.StartDate, [Is].EqualTo(#12/17/2026#))
         Assert.That(task.DueDate, [Is].EqualTo(#12/17/2026#))
     End Sub
+
+    <Test> Public Sub ASyncOnTheListsScreenShowsWhatItImported()
+        Program.Run(
+            Sub(main)
+                Sync({"Home", "Groceries", "Milk"}, {"Home", "Hardware", "Nails"})
+                Assert.That(Program.Names(modMain.frmMain.ladvList), [Is].EqualTo("Groceries,Hardware"))
+                Assert.That(modMain.frmMain.ladvList.DataRows(0)(6), [Is].EqualTo("1 " & Program.Text("lbl_Open")))
+            End Sub)
+    End Sub
+
+    <Test> Public Sub WhileLockedTheMenuDoesNotReachTheDatabase()
+        Program.Run(
+            Sub(main)
+                File.Create(Lock).Dispose()
+                WaitFor(Function() Not modMain.frmMain.Enabled)
+                Program.Choose(modMain.frmMain.sysMenuData, 2)
+                Program.Later(main, Sub() File.Delete(Lock))
+            End Sub,
+            Sub(main) Assert.That(modMain.frmMain.advL_MenuSys.Visible, [Is].False))
+    End Sub
+
+    <Test> Public Sub ADialogDoesNotShowTheLockNotice()
+        Program.Run(
+            Sub(main) Program.Later(main, Sub() Program.Press(modMain.frmMain.tbarMain, 2)),
+            Sub(help)
+                Assert.That(modMain.frmMain.pnlDBLocked.Visible, [Is].False)
+                Program.Press(CType(help, frm_Help).tbarMain, 2)
+            End Sub)
+    End Sub
 End Class

@@ -127,4 +127,20 @@ Public Class FolderTests
                 Assert.That(Program.Scalar("SELECT group_concat(fldItem) FROM tblListContent WHERE fldCat = 'Work'"), [Is].EqualTo("Milk,Passport"))
             End Sub)
     End Sub
+
+    <Test> Public Sub TheWindowAndItsToolbarKeepTheirSizeAcrossScreenSwitches()
+        sql.Clear()
+        Holding("Work", 1, "Shopping", "Milk")
+        Program.Seed(sql.ToArray)
+        Program.Run(
+            Sub(m)
+                Dim size As Size = m.Size, bar As Rectangle = Screen.tbarMain.Bounds
+                For i As Integer = 1 To 2
+                    Screen.cmdCategory.PerformClick()
+                    Screen.cmdChoiceBack.PerformClick()
+                Next
+                Assert.That(m.Size, [Is].EqualTo(size))
+                Assert.That(Screen.tbarMain.Bounds, [Is].EqualTo(bar))
+            End Sub)
+    End Sub
 End Class

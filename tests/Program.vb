@@ -91,8 +91,9 @@ Public Module Program
                                  End Sub))
     End Sub
 
-    ''' <summary>Opens a menu of the main window and taps one of its rows (Later).</summary>
+    ''' <summary>Opens a menu of the main window and taps one of its rows (Later); as on the menu bar, a disabled menu does not open.</summary>
     Public Sub Choose(ByVal menu As MenuItem, ByVal row As Integer)
+        If Not menu.Enabled Then Return
         menu.PerformClick()
         Later(modMain.frmMain, Sub() Tap(modMain.frmMain.advL_MenuSys, row, 1))
     End Sub
