@@ -590,13 +590,13 @@ Public Class frm_Enter
                 End Try
             Case SectType.List
                 '**Nachsehen, ob die Liste schon vorhanden ist
-                If Not Me.detViewInsEdit.Items(0).Tag = Me.detViewInsEdit.Items(0).Value Then
+                If Not (Me.detViewInsEdit.Items(0).Tag = Me.detViewInsEdit.Items(0).Value And wkCurrCat = Me.detViewInsEditDetails.Items(2).Value) Then
                     sqlString = "SELECT * FROM tblLists WHERE fldListName = @ListName"
                     sqlString &= " AND fldCat = @Cat"
 
                     rs = New SqlCeCommand(sqlString, intConDatabase)
                     rs.Parameters.AddWithValue("@ListName", Me.detViewInsEdit.Items(0).Value.ToString)
-                    rs.Parameters.AddWithValue("@Cat", wkCurrCat)
+                    rs.Parameters.AddWithValue("@Cat", Me.detViewInsEditDetails.Items(2).Value.ToString)
 
                     If rs.ExecuteScalar IsNot Nothing Then
                         MessageBox.Show(int_pW_LanguageText.getMessage("msgErr_ListExists"), int_pW_LanguageText.getMessage("msgCapt_Error"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)

@@ -130,6 +130,25 @@ Public Class ListTests
             End Sub)
     End Sub
 
+    <Test> Public Sub EditAListRefusesANameTakenInTheFolderItGoesTo()
+        Setup("INSERT INTO tblLists (fldListName, fldCat) VALUES ('Seeds', 'Home')")
+        Dim ok As Action(Of Form) = Sub(dialog) Program.Later(dialog, Sub() Program.Press(CType(dialog, frm_Enter).tbarMain, 1))
+        Program.Run(
+            Sub(f) Program.Later(f, Sub() Program.Tap(Main.ladvList, 1, 4)),
+            Sub(dialog)
+                CType(dialog, frm_Enter).detViewInsEditDetails.Items(2).Value = "Home"
+                ok(dialog)
+            End Sub,
+            Program.Reply("msgErr_ListExists", "OK"),
+            Sub(dialog)
+                CType(dialog, frm_Enter).detViewInsEdit.Items(0).Value = "Seeds"
+                ok(dialog)
+            End Sub,
+            Program.Reply("msgErr_ListExists", "OK"),
+            Sub(dialog) Program.Press(CType(dialog, frm_Enter).tbarMain, 0),
+            Sub(f) Assert.That(Program.Count("tblLists WHERE fldCat = 'Home'"), [Is].EqualTo(2)))
+    End Sub
+
     <Test> Public Sub DeleteAListTakesItsItemsAndTheirDeviceTasks()
         Setup("UPDATE tblListContent SET fldOID = 1 WHERE fldItem = 'Milk'")
         Dim t As Task = New OutlookSession().Tasks.Items.AddNew()
