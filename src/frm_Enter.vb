@@ -1109,6 +1109,19 @@ Public Class frm_Enter
                     End If
                 End If
 
+                sqlString = "SELECT * FROM tblListContent WHERE fldListName = @ListName AND fldItem = @Item"
+                sqlString &= " AND fldCat = @Cat"
+
+                rs = New SqlCeCommand(sqlString, intConDatabase)
+                rs.Parameters.AddWithValue("@ListName", wkCurrListName)
+                rs.Parameters.AddWithValue("@Item", Me.detViewInsEdit.Items(0).Value.ToString)
+                rs.Parameters.AddWithValue("@Cat", wkCurrCat)
+
+                If rs.ExecuteScalar IsNot Nothing Then
+                    MessageBox.Show(int_pW_LanguageText.getMessage("msgErr_ToDoExists"), int_pW_LanguageText.getMessage("msgCapt_Error"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+                    Exit Sub
+                End If
+
                 ' TaskOID stays 0 when auto tasks are off or task creation throws. That 0 is
                 ' stored in fldOID and later read as "no linked task". A failed task still lets
                 ' the item be inserted.
@@ -1151,21 +1164,6 @@ Public Class frm_Enter
                     TaskEventEnabled = True
                 End If
 
-
-                sqlString = "SELECT * FROM tblListContent WHERE fldListName = @ListName AND fldItem = @Item"
-                sqlString &= " AND fldCat = @Cat"
-
-                rs = New SqlCeCommand(sqlString, intConDatabase)
-                rs.Parameters.AddWithValue("@ListName", wkCurrListName)
-                rs.Parameters.AddWithValue("@Item", Me.detViewInsEdit.Items(0).Value.ToString)
-                rs.Parameters.AddWithValue("@Cat", wkCurrCat)
-
-                ' The duplicate check for items runs after the organizer task has already been
-                ' created.
-                If rs.ExecuteScalar IsNot Nothing Then
-                    MessageBox.Show(int_pW_LanguageText.getMessage("msgErr_ToDoExists"), int_pW_LanguageText.getMessage("msgCapt_Error"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
-                    Exit Sub
-                End If
 
                 'Wenn Item noch nicht existiert, dann anlegen
                 '--> ohne Insert-Constraint, da hier freies Hinzufügen erlaubt ist

@@ -150,6 +150,16 @@ Public Class ItemTests
             Sub(m) Assert.That(Program.Count("tblListContent WHERE fldItem = 'Bread'"), [Is].EqualTo(1)))
     End Sub
 
+    <Test> Public Sub ARefusedDuplicateItemMakesNoDeviceTask()
+        Program.Seed(FolderRow, ListRow, ItemRow("Bread"), "UPDATE tblConfigs SET fldAutoTask = 1")
+        Program.Run(
+            Sub(m) Program.Later(m, Sub() Program.Tap(Screen.ladvList, 0, 3)),
+            Saves("Bread"),
+            Program.Reply("msgErr_ToDoExists", "OK"),
+            Presses(0))
+        Assert.That(New InTheHand.WindowsMobile.PocketOutlook.OutlookSession().Tasks.Items, [Is].Empty)
+    End Sub
+
     <Test> Public Sub UnregisteredTheThirdItemWarnsAndAFourthIsRefusedEverywhere()
         Program.Seed(Shop("Milk", "Bread"))
         Program.Run(
