@@ -581,6 +581,10 @@ Public Class frm_Enter
                     ' on wkCurrCat still find its rows.
                     If wkCurrCat = Me.detViewInsEdit.Items(0).Tag Then
                         wkCurrCat = CStr(Me.detViewInsEdit.Items(0).Value)
+                        rs = New SqlCeCommand("UPDATE tblConfigs SET fldLastCatID = @LastCat WHERE fldID = 0", intConDatabase)
+                        rs.Parameters.AddWithValue("@LastCat", wkCurrCat)
+                        rs.ExecuteNonQuery()
+                        rs.Dispose()
                     End If
                 Catch exp As Exception
                     MessageBox.Show(int_pW_LanguageText.getMessage("msgErr_UpdateCat"), int_pW_LanguageText.getMessage("msgCapt_Error"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)

@@ -293,6 +293,10 @@ Partial Public Class frm_Main
                             ' otherwise query a name with no rows.
                             If wkCurrCat = e.DataRow(ColumnCat.Category) Then
                                 wkCurrCat = wkNewCatName
+                                wkSQLCmd = New SqlCeCommand("UPDATE tblConfigs SET fldLastCatID = @LastCat WHERE fldID = 0", intConDatabase)
+                                wkSQLCmd.Parameters.AddWithValue("@LastCat", wkCurrCat)
+                                wkSQLCmd.ExecuteNonQuery()
+                                wkSQLCmd.Dispose()
                             End If
                         Catch exp As Exception
                             MessageBox.Show(int_pW_LanguageText.getMessage("msgErr_DelCat"), int_pW_LanguageText.getMessage("msgCapt_Error"), _

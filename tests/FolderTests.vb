@@ -61,6 +61,26 @@ Public Class FolderTests
             End Sub)
     End Sub
 
+    <Test> Public Sub RenamingOrDeletingTheCurrentFolderStoresTheFolderThatIsCurrentThen()
+        sql.Clear()
+        Holding("Work", 1, "Shopping")
+        Holding("Home", 0, "Garden")
+        sql.Add("UPDATE tblConfigs SET fldLastCatID = 'Home'")
+        Program.Seed(sql.ToArray)
+        Program.Run(
+            Sub(m)
+                Screen.cmdCategory.PerformClick()
+                Program.Later(m, Sub() Program.Tap(Screen.ladvChoice, 0, 3))
+            End Sub,
+            Presses(1, "House"),
+            Sub(m)
+                Assert.That(Program.Scalar("SELECT fldLastCatID FROM tblConfigs"), [Is].EqualTo("House"))
+                Program.Later(m, Sub() Program.Tap(Screen.ladvChoice, 0, 4))
+            End Sub,
+            Program.Reply("msgQ_DelCat", "No"))
+        Program.Run(Sub(m) Assert.That(Screen.lblHeader.Text, [Is].EqualTo(Program.Text("lbl_Header_Cat") & "Work")))
+    End Sub
+
     <Test> Public Sub TheFoldersToDoAndEntryScreensTakeThePortraitSquareOrLandscapeLayout()
         Program.Seed(FolderRow)
         Dim sizes() As Size = {New Size(240, 320), New Size(240, 214), New Size(320, 214)}
