@@ -447,9 +447,10 @@ Partial Public Class frm_Main
                     End If
                 ElseIf e.CellIndex = 8 Then 'Add/Edit Task
 
-                    ' Same capture-rebuild-refill sequence as for adding an item. Here the list
-                    ' name used is whatever wkCurrListName already holds.
+                    ' Same capture-rebuild-refill sequence as for adding an item, with the list
+                    ' name taken from the tapped row.
                     Dim wkRowIndex As Integer = e.RowIndex
+                    wkCurrListName = e.DataRow(1)
                     Cursor.Current = Cursors.WaitCursor
                     Dim wkTask As New frm_Task
                     If wkTask.ShowDialog = 1 Then

@@ -97,6 +97,24 @@ Public Class TaskTests
         Assert.That(Tasks(), [Is].Empty)
     End Sub
 
+    <Test> Public Sub TasksDialogOpensOnTheTappedList()
+        Prepare(Del, 0, "Apples", "Bread")
+        Program.Run(Sub(m)
+                        Program.Execute("INSERT INTO tblLists (fldListName, fldCat) VALUES ('Hardware', 'Work')")
+                        Program.Execute("INSERT INTO tblListContent (fldListName, fldCat, fldItem) VALUES ('Hardware', 'Work', 'Nails')")
+                        modMain.frmMain.LoadChoiceData()
+                        Program.Tap(modMain.frmMain.ladvList, 1, 1)
+                        Program.Later(m, Sub() Program.Tap(modMain.frmMain.ladvList, 0, 4))
+                    End Sub,
+                    Sub(d) Program.Press(CType(d, frm_Enter).tbarMain, 0),
+                    Sub(m) Program.Later(m, Sub() Program.Tap(modMain.frmMain.ladvList, 1, 8)),
+                    Sub(d)
+                        Assert.That(CType(d, frm_Task).dtvListName.Items(0).Text, [Is].EqualTo("Shop"))
+                        Tick(True, True)(d)
+                    End Sub)
+        Assert.That(TaskOf(Oid("Bread")).Subject, [Is].EqualTo("Bread (Shop)"))
+    End Sub
+
     <Test> Public Sub TasksDialogHeaderBoxTicksAllAndExportSettingLeavesCompletedOut()
         Prepare(Unlink, 0, "Apples", "Bread", "Milk")
         Program.Run(Sub(m) Program.Execute("UPDATE tblListContent SET fldBilled = 1 WHERE fldItem = 'Milk'"),
