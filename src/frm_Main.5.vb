@@ -331,8 +331,9 @@ Partial Public Class frm_Main
                     End If
                 ElseIf e.CellIndex = 4 Then  'Rename List
 
-                    ' Captured before the rebuild for the same reason as in Add new Item.
-                    Dim wkRowIndex As Integer = e.RowIndex
+                    ' The rebuild can move the list, so its row is found again by its name; it
+                    ' stays -1 when the list has moved to another folder.
+                    Dim wkRowIndex As Integer = -1
                     Cursor.Current = Cursors.WaitCursor
                     wkCurrListName = e.DataRow(1)
                     Dim wkEnter As New frm_Enter(frm_Enter.SectType.List, True, , wkCurrListName)
@@ -340,12 +341,14 @@ Partial Public Class frm_Main
                         LoadChoiceData()
                         ' Any exception while reselecting or refilling the items is discarded. The
                         ' rename done in the dialog stays in effect and the list simply shows
-                        ' collapsed.
+                        ' collapsed, as it does when the list has moved to another folder.
                         Try
+                            For Each wkRowScan As Resco.Controls.Row In ladvList.DataRows
+                                If wkRowScan(1) = wkCurrListName And wkEnter.detViewInsEditDetails.Items(2).Value = wkCurrCat Then wkRowIndex = ladvList.DataRows.IndexOf(wkRowScan)
+                            Next
                             ladvList.DataRows(wkRowIndex).Selected = True
 
-                            ' wkCurrListName still holds the name read from the row before the
-                            ' dialog.
+                            ' wkCurrListName has followed a rename in the dialog.
                             Dim sqlStr As String = "SELECT * FROM tblListContent WHERE fldListName = '" & wkCurrListName.Replace("'", "''") & "'"
                             sqlStr = sqlStr & " AND fldCat = '" & wkCurrCat.Replace("'", "''") & "' ORDER BY fldPriority ASC, fldItem DESC"
                             Dim sqlCom As New SqlCeCommand(sqlStr, intConDatabase)

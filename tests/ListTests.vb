@@ -149,6 +149,30 @@ Public Class ListTests
             Sub(f) Assert.That(Program.Count("tblLists WHERE fldCat = 'Home'"), [Is].EqualTo(2)))
     End Sub
 
+    <Test> Public Sub EditAListFromItsExpandedRowKeepsThatListExpanded()
+        Setup()
+        Program.Run(
+            Sub(f)
+                Program.Tap(Main.ladvList, 1, 1)
+                Program.Later(f, Sub() Program.Tap(Main.ladvList, 1, 4))
+            End Sub,
+            Sub(dialog)
+                CType(dialog, frm_Enter).detViewInsEdit.Items(0).Value = "Food"
+                CType(dialog, frm_Enter).cmdPriorHigh.PerformClick()
+                Program.Press(CType(dialog, frm_Enter).tbarMain, 1)
+            End Sub,
+            Sub(f)
+                Assert.That(Program.Names(Main.ladvList), [Is].EqualTo("Food,Bread*,Milk*,Hardware"))
+                Program.Later(f, Sub() Program.Tap(Main.ladvList, 0, 4))
+            End Sub,
+            Sub(dialog)
+                CType(dialog, frm_Enter).detViewInsEdit.Items(0).Value = "Hardware"
+                CType(dialog, frm_Enter).detViewInsEditDetails.Items(2).Value = "Home"
+                Program.Press(CType(dialog, frm_Enter).tbarMain, 1)
+            End Sub,
+            Sub(f) Assert.That(Main.ladvList.SelectedRow, [Is].Null, "the moved list's name is another list's here"))
+    End Sub
+
     <Test> Public Sub DeleteAListTakesItsItemsAndTheirDeviceTasks()
         Setup("UPDATE tblListContent SET fldOID = 1 WHERE fldItem = 'Milk'")
         Dim t As Task = New OutlookSession().Tasks.Items.AddNew()
