@@ -125,7 +125,10 @@ Public Module modMain
     ''' </summary>
     Public Sub MakeToolbar(ByVal tbar As ToolBar, ByVal type As tbarType)
         tbar.Buttons.Clear()
-        If tbar.Dock <> DockStyle.Bottom Then tbar.Parent.ClientSize += New Size(0, tbar.Height) ' below the content, as on the device
+        ' The first time, the form grows by the toolbar below its content, as on the device. It grows
+        ' through ClientSize, which Mono restores whenever Me.Menu is set, and the layout is redone
+        ' so that the docked toolbar follows such a change.
+        If tbar.Dock <> DockStyle.Bottom Then tbar.Parent.ClientSize += New Size(0, tbar.Height)
         tbar.Dock = DockStyle.Bottom
         tbar.BringToFront()
         tbar.Parent.PerformLayout()
