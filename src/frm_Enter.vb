@@ -556,6 +556,7 @@ Public Class frm_Enter
                     sqlString = "Update tblLists SET fldCat = @NewCat"
                     sqlString &= " WHERE fldCat = @OldCat"
                     rs = New SqlCeCommand(sqlString, intConDatabase)
+                    rs.Transaction = trans
                     rs.Parameters.AddWithValue("@NewCat", Me.detViewInsEdit.Items(0).Value.ToString)
                     rs.Parameters.AddWithValue("@OldCat", Me.detViewInsEdit.Items(0).Tag.ToString)
                     rs.ExecuteNonQuery()
@@ -563,6 +564,7 @@ Public Class frm_Enter
                     sqlString = "Update tblListContent SET fldCat = @NewCat"
                     sqlString &= " WHERE fldCat = @OldCat"
                     rs = New SqlCeCommand(sqlString, intConDatabase)
+                    rs.Transaction = trans
                     rs.Parameters.AddWithValue("@NewCat", Me.detViewInsEdit.Items(0).Value.ToString)
                     rs.Parameters.AddWithValue("@OldCat", Me.detViewInsEdit.Items(0).Tag.ToString)
                     rs.ExecuteNonQuery()
@@ -570,6 +572,7 @@ Public Class frm_Enter
                     sqlString = "UPDATE tblCategory SET fldCatName = @NewCat"
                     sqlString &= ", fldPriority = @Priority WHERE fldCatName = @OldCat"
                     rs = New SqlCeCommand(sqlString, intConDatabase)
+                    rs.Transaction = trans
                     rs.Parameters.AddWithValue("@NewCat", Me.detViewInsEdit.Items(0).Value.ToString)
                     rs.Parameters.AddWithValue("@Priority", Me.cmdPriorNorm.Tag)
                     rs.Parameters.AddWithValue("@OldCat", Me.detViewInsEdit.Items(0).Tag.ToString)
@@ -617,6 +620,7 @@ Public Class frm_Enter
                     sqlString &= ", fldCat = @NewCat WHERE fldListName = @OldName"
                     sqlString &= " AND fldCat = @Cat"
                     rs = New SqlCeCommand(sqlString, intConDatabase)
+                    rs.Transaction = trans
                     rs.Parameters.AddWithValue("@NewName", Me.detViewInsEdit.Items(0).Value.ToString)
                     rs.Parameters.AddWithValue("@NewCat", Me.detViewInsEditDetails.Items(2).Text.ToString)
                     rs.Parameters.AddWithValue("@OldName", Me.detViewInsEdit.Items(0).Tag.ToString)
@@ -629,6 +633,7 @@ Public Class frm_Enter
                     sqlString &= " WHERE fldListName = @OldName"
                     sqlString &= " AND fldCat = @Cat"
                     rs = New SqlCeCommand(sqlString, intConDatabase)
+                    rs.Transaction = trans
                     rs.Parameters.AddWithValue("@NewName", Me.detViewInsEdit.Items(0).Value.ToString)
                     rs.Parameters.AddWithValue("@Priority", Me.cmdPriorNorm.Tag)
                     rs.Parameters.AddWithValue("@NewCat", Me.detViewInsEditDetails.Items(2).Value.ToString)
@@ -685,6 +690,7 @@ Public Class frm_Enter
                     sqlString &= " WHERE fldListName = @ListName AND fldItem = @OldItem"
                     sqlString &= " AND fldCat = @Cat"
                     rs = New SqlCeCommand(sqlString, intConDatabase)
+                    rs.Transaction = trans
                     rs.Parameters.AddWithValue("@NewItem", Me.detViewInsEdit.Items(0).Value.ToString)
                     rs.Parameters.AddWithValue("@Priority", Me.cmdPriorNorm.Tag)
                     If Me.detViewInsEditDetails.Items(0).Value = ItemDateTime.NoneDateTime Then
@@ -853,18 +859,21 @@ Public Class frm_Enter
                         frmHelp = New frm_Help(frm_Help.HelpType.Enter_Category)
                         modMain.PlayMenuSound(Soundtype.MenuPopUp)
                         frmHelp.ShowDialog()
+                        frmHelp.Dispose()
                     Case SectType.Item
                         Dim frmHelp As frm_Help
                         Cursor.Current = Cursors.WaitCursor
                         frmHelp = New frm_Help(frm_Help.HelpType.Enter_ToDo)
                         modMain.PlayMenuSound(Soundtype.MenuPopUp)
                         frmHelp.ShowDialog()
+                        frmHelp.Dispose()
                     Case SectType.List
                         Dim frmHelp As frm_Help
                         Cursor.Current = Cursors.WaitCursor
                         frmHelp = New frm_Help(frm_Help.HelpType.Enter_List)
                         modMain.PlayMenuSound(Soundtype.MenuPopUp)
                         frmHelp.ShowDialog()
+                        frmHelp.Dispose()
                 End Select
         End Select
     End Sub
@@ -888,14 +897,18 @@ Public Class frm_Enter
             sqlString &= " AND fldItem = @Item"
             sqlString &= " AND fldCat = @Cat"
             rs = New SqlCeCommand(sqlString, intConDatabase)
+            rs.Transaction = trans
             rs.Parameters.AddWithValue("@ListName", wkCurrListName)
             rs.Parameters.AddWithValue("@Item", dRow.Item(0).ToString)
             rs.Parameters.AddWithValue("@Cat", wkCurrCat)
 
-            'Planitem auslesen
-            Dim wkTask As Task = CType(PimItem.FromItemId(New ItemId(CInt(rs.ExecuteScalar))), Task)
+            'Planitem auslesen; fldOID 0 is an item whose task could not be made
+            Dim wkOID As Integer = CInt(rs.ExecuteScalar)
+            If wkOID <> 0 Then
+                Dim wkTask As Task = CType(PimItem.FromItemId(New ItemId(wkOID)), Task)
 
-            wkTask.Delete()
+                wkTask.Delete()
+            End If
             rs.Dispose()
         Next
         Return True
@@ -1030,6 +1043,7 @@ Public Class frm_Enter
                 sqlString = "SELECT * FROM tblCategory WHERE fldCatName = @CatName"
 
                 rs = New SqlCeCommand(sqlString, intConDatabase)
+                rs.Transaction = trans
                 rs.Parameters.AddWithValue("@CatName", Me.detViewInsEdit.Items(0).Value.ToString)
 
                 If rs.ExecuteScalar IsNot Nothing Then
@@ -1042,6 +1056,7 @@ Public Class frm_Enter
                 sqlString &= "@CatName, "
                 sqlString &= "@Priority)"
                 rs = New SqlCeCommand(sqlString, intConDatabase)
+                rs.Transaction = trans
                 rs.Parameters.AddWithValue("@CatName", Me.detViewInsEdit.Items(0).Value.ToString)
                 rs.Parameters.AddWithValue("@Priority", Me.cmdPriorNorm.Tag)
 
@@ -1058,6 +1073,7 @@ Public Class frm_Enter
                 sqlString &= " AND fldCat = @Cat"
 
                 rs = New SqlCeCommand(sqlString, intConDatabase)
+                rs.Transaction = trans
                 rs.Parameters.AddWithValue("@ListName", Me.detViewInsEdit.Items(0).Value.ToString)
                 rs.Parameters.AddWithValue("@Cat", Me.detViewInsEditDetails.Items(2).Value.ToString)
 
@@ -1072,6 +1088,7 @@ Public Class frm_Enter
                 sqlString &= "@Priority, "
                 sqlString &= "@Cat, @Insert, @Ends)"
                 rs = New SqlCeCommand(sqlString, intConDatabase)
+                rs.Transaction = trans
                 rs.Parameters.AddWithValue("@ListName", Me.detViewInsEdit.Items(0).Value.ToString)
                 rs.Parameters.AddWithValue("@Priority", Me.cmdPriorNorm.Tag)
                 rs.Parameters.AddWithValue("@Cat", Me.detViewInsEditDetails.Items(2).Value.ToString)
@@ -1103,6 +1120,7 @@ Public Class frm_Enter
                     'Zahl der Einträge nachsehen
                     sqlString = "SELECT COUNT(*) AS SumItems FROM tblListContent"
                     rs = New SqlCeCommand(sqlString, intConDatabase)
+                    rs.Transaction = trans
                     Dim itmCount As Integer = CInt(rs.ExecuteScalar)
 
                     If itmCount >= 3 Then
@@ -1117,6 +1135,7 @@ Public Class frm_Enter
                 sqlString &= " AND fldCat = @Cat"
 
                 rs = New SqlCeCommand(sqlString, intConDatabase)
+                rs.Transaction = trans
                 rs.Parameters.AddWithValue("@ListName", wkCurrListName)
                 rs.Parameters.AddWithValue("@Item", Me.detViewInsEdit.Items(0).Value.ToString)
                 rs.Parameters.AddWithValue("@Cat", wkCurrCat)
@@ -1174,6 +1193,7 @@ Public Class frm_Enter
                 sqlString = "INSERT INTO tblListContent (fldListName, fldItem, fldPriority, fldInsert, fldEnds, fldBilled, fldFinish, fldOID, fldCat, fldNote) VALUES ("
                 sqlString &= "@ListName, @Item, @Priority, @Insert, @Ends, @Billed, @Finish, @OID, @Cat, @Note)"
                 rs = New SqlCeCommand(sqlString, intConDatabase)
+                rs.Transaction = trans
                 rs.Parameters.AddWithValue("@ListName", wkCurrListName)
                 rs.Parameters.AddWithValue("@Item", Me.detViewInsEdit.Items(0).Value.ToString)
                 rs.Parameters.AddWithValue("@Priority", Me.cmdPriorNorm.Tag)
@@ -1210,6 +1230,7 @@ Public Class frm_Enter
                     'Zahl der Einträge nachsehen
                     sqlString = "SELECT COUNT(*) AS SumItems FROM tblListContent"
                     rs = New SqlCeCommand(sqlString, intConDatabase)
+                    rs.Transaction = trans
                     Dim itmCount As Integer = CInt(rs.ExecuteScalar)
 
                     If itmCount >= 3 Then

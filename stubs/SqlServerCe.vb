@@ -168,6 +168,7 @@ Namespace System.Data.SqlServerCe
     Public Class SqlCeCommand
         Implements IDisposable
         Public Property Connection As SqlCeConnection
+        Public Property Transaction As SqlCeTransaction ' kept only: every command already runs in the connection's open transaction
         Public Property CommandText As String
         Public Property CommandType As CommandType = CommandType.Text
         Public ReadOnly Property Parameters As New SqlCeParameterCollection
