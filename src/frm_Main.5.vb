@@ -63,6 +63,7 @@ Partial Public Class frm_Main
                     If wkEnter.ShowDialog = 1 Then
                         LoadChoiceData()
                     End If
+                    wkEnter.Dispose()
                     ' Closes the soft input panel in case the dialog left it open.
                     If SIP.Enabled Then
                         SIP.Enabled = False
@@ -75,6 +76,7 @@ Partial Public Class frm_Main
                     If wkEnter.ShowDialog = 1 Then
                         LoadChoiceData()
                     End If
+                    wkEnter.Dispose()
 
                 ElseIf e.CellIndex = 5 Then  'Delete List
 
@@ -326,6 +328,7 @@ Partial Public Class frm_Main
                         sqlRead.Dispose()
                         sqlCom.Dispose()
                     End If
+                    wkEnter.Dispose()
                     If SIP.Enabled Then
                         SIP.Enabled = False
                     End If
@@ -416,6 +419,7 @@ Partial Public Class frm_Main
                         Catch ex As Exception
                         End Try
                     End If
+                    wkEnter.Dispose()
                     If SIP.Enabled Then
                         SIP.Enabled = False
                     End If
@@ -710,6 +714,7 @@ Partial Public Class frm_Main
                         sqlRead.Dispose()
                         sqlCom.Dispose()
                     End If
+                    wkEnter.Dispose()
                 ElseIf e.CellIndex = 3 Then  'Deleting Item
 
                     If MessageBox.Show(int_pW_LanguageText.getMessage("msgQ_DelToDo"), int_pW_LanguageText.getMessage("msgCapt_Delete"), MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = DialogResult.Yes Then

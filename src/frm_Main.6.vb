@@ -30,6 +30,7 @@ Partial Public Class frm_Main
             If frm_NewList.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 LoadChoiceData()
             End If
+            frm_NewList.Dispose()
         ElseIf wkCurrSection = Sections.ToDos Then
             'Löschen der Liste
             If MessageBox.Show(int_pW_LanguageText.getMessage("msgQ_DelList"), int_pW_LanguageText.getMessage("msgCapt_Delete"), MessageBoxButtons.YesNo, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1) = System.Windows.Forms.DialogResult.Yes Then
@@ -48,6 +49,7 @@ Partial Public Class frm_Main
                 cmmMainComm.Parameters.AddWithValue("@ListName", modMain.wkCurrListName)
                 cmmMainComm.Parameters.AddWithValue("@Cat", modMain.wkCurrCat)
                 cmmMainComm.ExecuteNonQuery()
+                cmmMainComm.Dispose()
 
                 'Name der Liste aus der Tabelle herauslöschen
                 wkSQLAsk = "DELETE FROM tblLists WHERE fldListName = @ListName"
