@@ -52,12 +52,13 @@ Partial Public Class frm_Main
                     ' example "3 " plus lbl_Open.
                     wkSQLText = "SELECT COUNT(*) FROM tblListContent WHERE fldListName = '" & wkSQLDR("fldListName").ToString.Replace("'", "''") & "'"
                     wkSQLText += " AND fldCat = '" & wkCurrCat.Replace("'", "''") & "' AND fldBilled = 0"
-                    wkSQLCmd = New SqlCeCommand(wkSQLText, intConDatabase)
-                    wkRow(ColumnList.CompletedSumOpen) = wkSQLCmd.ExecuteScalar.ToString & " " & int_pW_LanguageText.getMessage("lbl_Open")
+                    Dim wkSQLCmdCount As New SqlCeCommand(wkSQLText, intConDatabase)
+                    wkRow(ColumnList.CompletedSumOpen) = wkSQLCmdCount.ExecuteScalar.ToString & " " & int_pW_LanguageText.getMessage("lbl_Open")
                     wkSQLText = "SELECT COUNT(*) FROM tblListContent WHERE fldListName = '" & wkSQLDR("fldListName").ToString.Replace("'", "''") & "'"
                     wkSQLText += " AND fldCat = '" & wkCurrCat.Replace("'", "''") & "'"
-                    wkSQLCmd = New SqlCeCommand(wkSQLText, intConDatabase)
-                    wkRow(ColumnList.CompletedSumAll) = wkSQLCmd.ExecuteScalar.ToString & " " & int_pW_LanguageText.getMessage("lbl_SumCount")
+                    wkSQLCmdCount.CommandText = wkSQLText
+                    wkRow(ColumnList.CompletedSumAll) = wkSQLCmdCount.ExecuteScalar.ToString & " " & int_pW_LanguageText.getMessage("lbl_SumCount")
+                    wkSQLCmdCount.Dispose()
                     wkRow(ColumnList.ManageCart) = 22
                     ladvList.DataRows.Add(wkRow)
                 Loop
@@ -229,6 +230,7 @@ Partial Public Class frm_Main
                     Try
                         wkSQLText = "Update tblCategory SET fldDefault = 0 WHERE fldDefault = 1"
                         wkSQLCmd = New SqlCeCommand(wkSQLText, intConDatabase)
+                        wkSQLCmd.Transaction = wkSQLTrans
                         wkSQLCmd.ExecuteNonQuery()
                         wkSQLText = "Update tblCategory SET fldDefault = 1 WHERE fldCatName = '" & _
                          e.DataRow(ColumnCat.Category).ToString.Replace("'", "''") & "'"
@@ -239,6 +241,8 @@ Partial Public Class frm_Main
                         LoadChoiceData()
                         ladvChoice.EnsureVisible(e.DataRow)
                     Catch exp As Exception
+                        MessageBox.Show(int_pW_LanguageText.getMessage("msgErr_UpdateCat"), int_pW_LanguageText.getMessage("msgCapt_Error"), _
+                          MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
                         wkSQLCmd.Dispose()
                         wkSQLTrans.Rollback()
                     End Try
@@ -250,6 +254,7 @@ Partial Public Class frm_Main
                 If blub.ShowDialog = DialogResult.OK Then
                     LoadChoiceData()
                 End If
+                blub.Dispose()
             Case ColumnCat.DeleteImg
                 ' The default category cannot be deleted. The No branch below relies on it staying
                 ' as the target for moved lists.
@@ -270,6 +275,7 @@ Partial Public Class frm_Main
                             ' (checked above), so lists are never moved onto it.
                             wkSQLText = "SELECT fldCatName FROM tblCategory WHERE fldDefault = 1"
                             wkSQLCmd = New SqlCeCommand(wkSQLText, intConDatabase)
+                            wkSQLCmd.Transaction = wkSQLTrans
                             Dim wkNewCatName As String = wkSQLCmd.ExecuteScalar.ToString
                             ' Lists and items are moved before the category row is deleted, so no
                             ' row is left pointing at a removed name if a later step fails inside
@@ -312,15 +318,17 @@ Partial Public Class frm_Main
                             wkSQLText = "SELECT * FROM tblLists WHERE fldCat = '" & _
                              e.DataRow(ColumnCat.Category).ToString.Replace("'", "''") & "'"
                             Dim wkSQLCmdLists As New SqlCeCommand(wkSQLText, intConDatabase)
+                            wkSQLCmdLists.Transaction = wkSQLTrans
                             wkSQLDR = wkSQLCmdLists.ExecuteReader
                             Do While wkSQLDR.Read
                                 ' TaskEventEnabled is off while tasks are deleted and back on
-                                ' before the list's rows are removed.
+                                ' before the list's rows are removed, or in the catch when a step fails.
                                 TaskEventEnabled = False
                                 wkSQLText = "SELECT * FROM tblListContent WHERE fldListName = '" & _
                                     wkSQLDR("fldListName").ToString.Replace("'", "''") & "' AND NOT fldOID = 0"
                                 wkSQLText += " AND fldCat = '" & e.DataRow(ColumnCat.Category).ToString.Replace("'", "''") & "'"
                                 wkSQLCmd = New SqlCeCommand(wkSQLText, intConDatabase)
+                                wkSQLCmd.Transaction = wkSQLTrans
                                 Dim wkSQLDRItems As SqlCeDataReader = wkSQLCmd.ExecuteReader
                                 ' These task deletions happen outside the database transaction, so
                                 ' a rollback further down leaves them deleted.
@@ -338,6 +346,7 @@ Partial Public Class frm_Main
                                 wkSQLText += " AND fldCat = '" & e.DataRow(ColumnCat.Category).ToString.Replace("'", "''") & "'"
                                 wkSQLCmd.CommandText = wkSQLText
                                 wkSQLCmd.ExecuteNonQuery()
+                                wkSQLCmd.Dispose()
                             Loop
                             ' After the per-list loop, all lists of the category are removed.
                             ' Items still tagged with the category but with no matching list row
@@ -345,10 +354,11 @@ Partial Public Class frm_Main
                             wkSQLText = "DELETE FROM tblLists WHERE fldCat = '" & _
                              e.DataRow(ColumnCat.Category).ToString.Replace("'", "''") & "'"
                             wkSQLCmd = New SqlCeCommand(wkSQLText, intConDatabase)
+                            wkSQLCmd.Transaction = wkSQLTrans
                             wkSQLCmd.ExecuteNonQuery()
                             wkSQLText = "DELETE FROM tblListContent WHERE fldCat = '" & _
                              e.DataRow(ColumnCat.Category).ToString.Replace("'", "''") & "'"
-                            wkSQLCmd = New SqlCeCommand(wkSQLText, intConDatabase)
+                            wkSQLCmd.CommandText = wkSQLText
                             wkSQLCmd.ExecuteNonQuery()
                             wkSQLText = "DELETE FROM tblCategory WHERE fldCatName = '" & _
                              e.DataRow(ColumnCat.Category).ToString.Replace("'", "''") & "'"
@@ -358,6 +368,7 @@ Partial Public Class frm_Main
                             wkSQLTrans.Dispose()
                             wkSQLDR.Close()
                             wkSQLDR.Dispose()
+                            wkSQLCmdLists.Dispose()
                             wkSQLCmd.Dispose()
                             ' The deleted category was the open one. Switch to the default
                             ' category and store it in tblConfigs so the deleted name is not
@@ -376,6 +387,7 @@ Partial Public Class frm_Main
                         Catch exp As Exception
                             MessageBox.Show(int_pW_LanguageText.getMessage("msgErr_DelCat"), int_pW_LanguageText.getMessage("msgCapt_Error"), _
                               MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+                            TaskEventEnabled = True
                             wkSQLTrans.Rollback()
                             wkSQLTrans.Dispose()
                             wkSQLDR.Close()
@@ -411,6 +423,7 @@ Partial Public Class frm_Main
                 If blub.ShowDialog = DialogResult.OK Then
                     LoadChoiceData()
                 End If
+                blub.Dispose()
 
             Case Sections.ToDos
                 'Insert New Item
@@ -431,6 +444,7 @@ Partial Public Class frm_Main
                 If blub.ShowDialog = DialogResult.OK Then
                     LoadChoiceData()
                 End If
+                blub.Dispose()
 
         End Select
     End Sub

@@ -170,6 +170,7 @@ Namespace System.Data.SqlServerCe
         Public Property Connection As SqlCeConnection
         Public Property CommandText As String
         Public Property CommandType As CommandType = CommandType.Text
+        Public Property Transaction As SqlCeTransaction ' kept only: every command runs inside the open transaction
         Public ReadOnly Property Parameters As New SqlCeParameterCollection
 
         Public Sub New()
