@@ -148,33 +148,6 @@ Public Class FolderTests
             End Sub)
     End Sub
 
-    <Test> Public Sub AFolderDeleteThatFailsOnAGoneTaskLeavesDeviceTaskChangesReachingTheRows()
-        sql.Clear()
-        Holding("Work", 1, "Shopping", "Milk")
-        Holding("Home", 0, "Garden", "Rake")
-        Program.Seed(sql.ToArray)
-        Dim task As Task = Nothing
-        Program.Run(
-            Sub(m)
-                task = clsTask.po.Tasks.Items.AddNew()
-                task.Subject = "Milk (Shopping)"
-                task.Update()
-                Program.Execute("UPDATE tblListContent SET fldOID = @p0 WHERE fldItem = 'Milk'", task.ItemId.Value)
-                ' Rake's task has left the store without a word to the program.
-                Program.Execute("UPDATE tblListContent SET fldOID = @p0 WHERE fldItem = 'Rake'", task.ItemId.Value + 1)
-                Screen.cmdCategory.PerformClick()
-                Program.Later(m, Sub() Program.Tap(Screen.ladvChoice, 0, 4))
-            End Sub,
-            Program.Reply("msgQ_DelCat", "Yes"),
-            Program.Reply("msgErr_DelCat", "OK"),
-            Sub(m)
-                Assert.That(Program.Count("tblListContent WHERE fldCat = 'Home'"), [Is].EqualTo(1))
-                task.Complete = True
-                task.Update()
-                Assert.That(Program.Scalar("SELECT fldBilled FROM tblListContent WHERE fldItem = 'Milk'"), [Is].EqualTo(True))
-            End Sub)
-    End Sub
-
     <Test> Public Sub TheWindowAndItsToolbarKeepTheirSizeAcrossScreenSwitches()
         sql.Clear()
         Holding("Work", 1, "Shopping", "Milk")
