@@ -12,7 +12,7 @@ Public Class cls_Tasks
     Private refForm As System.Windows.Forms.Form
 
     Public Sub New(ByRef refForm As System.Windows.Forms.Form)
-        refForm = refForm
+        Me.refForm = refForm
         po = New OutlookSession
         InitHandler()
     End Sub
@@ -121,6 +121,7 @@ Public Class cls_Tasks
             td.Update()
             Return True
         Catch ex As Exception
+            TaskEventEnabled = True
             Return False
         End Try
 
@@ -134,7 +135,7 @@ Public Class cls_Tasks
             td.Delete()
 
         Catch ex As Exception
-
+            TaskEventEnabled = True
         End Try
 
     End Function

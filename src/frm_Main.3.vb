@@ -163,7 +163,8 @@ Partial Public Class frm_Main
             Application.DoEvents()
             Try
                 ' fldOID holds the task's item id. The lookup throws when no task has that id,
-                ' which sends the row to the Catch branch.
+                ' which sends the row to the Catch branch with itmTask still Nothing.
+                itmTask = Nothing
                 itmTask = PimItem.FromItemId(New ItemId(CInt(sqlData.Item("fldOID"))))
                 strSQL = "UPDATE tblListContent SET fldPriority = "
                 strSQL &= itmTask.Importance & ", "
@@ -197,14 +198,18 @@ Partial Public Class frm_Main
                 sqlCmndItem.ExecuteNonQuery()
                 sqlCmndItem.Dispose()
             Catch ex As Exception
-                If Not setDelItemByTask Then
-                    strSQL = "DELETE FROM tblListContent WHERE fldOID = " & sqlData.Item("fldOID")
-                Else
-                    strSQL = "UPDATE tblListContent SET fldOID = 0 WHERE fldOID = " & sqlData.Item("fldOID")
+                ' Only a task that is gone deletes or unlinks its row; any other error leaves the
+                ' row as it is.
+                If itmTask Is Nothing Then
+                    If Not setDelItemByTask Then
+                        strSQL = "DELETE FROM tblListContent WHERE fldOID = " & sqlData.Item("fldOID")
+                    Else
+                        strSQL = "UPDATE tblListContent SET fldOID = 0 WHERE fldOID = " & sqlData.Item("fldOID")
+                    End If
+                    sqlCmndItem = New SqlCeCommand(strSQL, intConDatabase)
+                    sqlCmndItem.ExecuteNonQuery()
+                    sqlCmndItem.Dispose()
                 End If
-                sqlCmndItem = New SqlCeCommand(strSQL, intConDatabase)
-                sqlCmndItem.ExecuteNonQuery()
-                sqlCmndItem.Dispose()
             End Try
             Application.DoEvents()
             ' The cap keeps Value within Maximum. Value starts at 1 and rises once per row, so the
