@@ -207,11 +207,12 @@ Public Class frm_Task : Inherits System.Windows.Forms.Form
                             lSql = "UPDATE tblListContent SET fldOID = " & outLTask.ItemId.Value & " WHERE fldItem = @Item"
                             lSql += " AND fldListName = @ListName"
                             lSql += " AND fldCat = @Cat"
-                            cSql = New SqlCeCommand(lSql, intConDatabase)
-                            cSql.Parameters.Add(New SqlCeParameter("@Item", dtItem.Text))
-                            cSql.Parameters.Add(New SqlCeParameter("@ListName", wkCurrListName))
-                            cSql.Parameters.Add(New SqlCeParameter("@Cat", wkCurrCat))
-                            cSql.ExecuteNonQuery()
+                            Dim c1Sql As New SqlCeCommand(lSql, intConDatabase)
+                            c1Sql.Parameters.Add(New SqlCeParameter("@Item", dtItem.Text))
+                            c1Sql.Parameters.Add(New SqlCeParameter("@ListName", wkCurrListName))
+                            c1Sql.Parameters.Add(New SqlCeParameter("@Cat", wkCurrCat))
+                            c1Sql.ExecuteNonQuery()
+                            c1Sql.Dispose()
                         Catch ex As Exception
 
                         End Try
@@ -225,12 +226,18 @@ Public Class frm_Task : Inherits System.Windows.Forms.Form
             Else
                 If Not dtItem.Tag = 0 Then
                     Try
-                        Dim outLTask As Task
-                        ' If FromItemId or Delete throws, the UPDATE is skipped and fldOID keeps
-                        ' the old id.
-                        outLTask = CType(PimItem.FromItemId(New ItemId(CInt(dtItem.Tag))), Task)
-                        TaskEventEnabled = False
-                        outLTask.Delete()
+                        Dim outLTask As Task = Nothing
+                        ' A task already gone from the store has nothing to delete, and its link
+                        ' is cleared all the same. If Delete throws, the UPDATE is skipped and
+                        ' fldOID keeps the old id.
+                        Try
+                            outLTask = CType(PimItem.FromItemId(New ItemId(CInt(dtItem.Tag))), Task)
+                        Catch ex As Exception
+                        End Try
+                        If outLTask IsNot Nothing Then
+                            TaskEventEnabled = False
+                            outLTask.Delete()
+                        End If
                         lSql = "UPDATE tblListContent SET fldOID = 0 WHERE fldItem = @Item"
                         lSql += " AND fldListName = @ListName"
                         lSql += " AND fldCat = @Cat"

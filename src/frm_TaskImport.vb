@@ -47,6 +47,7 @@ Public Class frm_TaskImport
 
     Private Function LoadData() As Boolean
         Dim sql As String
+        Dim rwItem As SqlCeDataReader = Nothing
         Cursor.Current = Cursors.WaitCursor
         Me.dtvItems.Items.Clear()
         Try
@@ -62,7 +63,7 @@ Public Class frm_TaskImport
             End If
             sql = "SELECT * FROM tblLists ORDER BY fldListName"
             Me.rs = New SqlCeCommand(sql, intConDatabase)
-            Dim rwItem As SqlCeDataReader = Me.rs.ExecuteReader
+            rwItem = Me.rs.ExecuteReader
             ' LoadData runs again after every import, so the combo is emptied before refilling to
             ' avoid duplicate list names.
             CType(Me.dtvListName.Items(0), Resco.Controls.ItemComboBox).Clear()
@@ -78,6 +79,9 @@ Public Class frm_TaskImport
                     sw = True
                 End With
             Loop
+            rwItem.Close()
+            rwItem.Dispose()
+            Me.rs.Dispose()
             ' At least one list is needed as a target. The first list by name is preselected.
             If sw = True Then
                 CType(Me.dtvListName.Items(0), Resco.Controls.ItemComboBox).SelectedIndex = 0
@@ -92,6 +96,7 @@ Public Class frm_TaskImport
             adp = New SqlCeDataAdapter(Me.rs)
             Dim ds As New DataSet
             adp.Fill(ds, "tblOIDs")
+            Me.rs.Dispose()
 
             Dim sw2 As Boolean = False
             For Each tsk In fld.Items
@@ -124,72 +129,80 @@ Public Class frm_TaskImport
                 Return True
             End If
 
-
-            rwItem.Close()
-            rwItem.Dispose()
-            Me.rs.Dispose()
-
         Catch ex As Exception
+            If rwItem IsNot Nothing Then rwItem.Close()
+            If Me.rs IsNot Nothing Then Me.rs.Dispose()
+            MessageBox.Show(ex.Message, modMain.int_pW_LanguageText.getMessage("msgCapt_Error"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         End Try
         Cursor.Current = Cursors.Default
     End Function
 
     Private Function SaveData() As Boolean
         Cursor.Current = Cursors.WaitCursor
-        ' This flag stays off for the whole insert loop and is set back at the end of SaveData.
+        ' This flag stays off for the whole insert loop and is set back when it ends, also on a
+        ' failure.
         modMain.TaskEventEnabled = False
         Dim strSQL As String
-        For Each dvitm As Resco.Controls.ItemCheckBox In Me.dtvItems.Items
-            If dvitm.Checked = True Then
-                Dim tsk As InTheHand.WindowsMobile.PocketOutlook.Task
-                tsk = InTheHand.WindowsMobile.PocketOutlook.PimItem.FromItemId(New InTheHand.WindowsMobile.PocketOutlook.ItemId(CInt(dvitm.Tag)))
-                strSQL = "INSERT INTO tblListContent (fldListName, fldItem, fldPriority, fldInsert, fldEnds, fldBilled, fldFinish, fldOID, fldCat, fldNote) VALUES (@ListName, @Item, @Priority, @Insert, @Ends, @Billed, @Finish, @OID, @Cat, @Note)"
-                Dim rs As New SqlCeCommand(strSQL, intConDatabase)
-                ' The list is identified by its displayed name, and the row's fldCat is copied
-                ' from that list's own category (the ValueMember).
-                rs.Parameters.Add(New SqlCeParameter("@ListName", Me.dtvListName.Items(0).Text))
-                rs.Parameters.Add(New SqlCeParameter("@Item", tsk.Subject))
-                rs.Parameters.Add(New SqlCeParameter("@Priority", CInt(tsk.Importance)))
-                ' A Pocket Outlook date of midnight on 1/1/0001 means no date set. It is stored as
-                ' SqlDateTime.MinValue (1/1/1753), the earliest value the SQL datetime type
-                ' accepts.
-                If tsk.StartDate = #12:00:00 AM# Then
-                    rs.Parameters.Add(New SqlCeParameter("@Insert", SqlTypes.SqlDateTime.MinValue.Value))
-                Else
-                    rs.Parameters.Add(New SqlCeParameter("@Insert", tsk.StartDate))
+        Dim rs As SqlCeCommand = Nothing
+        Try
+            For Each dvitm As Resco.Controls.ItemCheckBox In Me.dtvItems.Items
+                If dvitm.Checked = True Then
+                    Dim tsk As InTheHand.WindowsMobile.PocketOutlook.Task
+                    tsk = InTheHand.WindowsMobile.PocketOutlook.PimItem.FromItemId(New InTheHand.WindowsMobile.PocketOutlook.ItemId(CInt(dvitm.Tag)))
+                    strSQL = "INSERT INTO tblListContent (fldListName, fldItem, fldPriority, fldInsert, fldEnds, fldBilled, fldFinish, fldOID, fldCat, fldNote) VALUES (@ListName, @Item, @Priority, @Insert, @Ends, @Billed, @Finish, @OID, @Cat, @Note)"
+                    rs = New SqlCeCommand(strSQL, intConDatabase)
+                    ' The list is identified by its displayed name, and the row's fldCat is copied
+                    ' from that list's own category (the ValueMember).
+                    rs.Parameters.Add(New SqlCeParameter("@ListName", Me.dtvListName.Items(0).Text))
+                    rs.Parameters.Add(New SqlCeParameter("@Item", tsk.Subject))
+                    rs.Parameters.Add(New SqlCeParameter("@Priority", CInt(tsk.Importance)))
+                    ' A Pocket Outlook date of midnight on 1/1/0001 means no date set. It is stored as
+                    ' SqlDateTime.MinValue (1/1/1753), the earliest value the SQL datetime type
+                    ' accepts.
+                    If tsk.StartDate = #12:00:00 AM# Then
+                        rs.Parameters.Add(New SqlCeParameter("@Insert", SqlTypes.SqlDateTime.MinValue.Value))
+                    Else
+                        rs.Parameters.Add(New SqlCeParameter("@Insert", tsk.StartDate))
+                    End If
+
+                    If tsk.DueDate = #12:00:00 AM# Then
+                        rs.Parameters.Add(New SqlCeParameter("@Ends", SqlTypes.SqlDateTime.MinValue.Value))
+                    Else
+                        rs.Parameters.Add(New SqlCeParameter("@Ends", tsk.DueDate))
+                    End If
+
+                    If tsk.Complete = True Then
+                        ' Completion is stored as 1 or 0 in fldBilled.
+                        rs.Parameters.Add(New SqlCeParameter("@Billed", 1))
+                    Else
+                        rs.Parameters.Add(New SqlCeParameter("@Billed", 0))
+                    End If
+                    If tsk.DateCompleted = #12:00:00 AM# Then
+                        rs.Parameters.Add(New SqlCeParameter("@Finish", SqlTypes.SqlDateTime.MinValue.Value))
+                    Else
+                        rs.Parameters.Add(New SqlCeParameter("@Finish", tsk.DateCompleted))
+                    End If
+
+                    ' This integer is what LoadData matches against fldOID to hide imported tasks.
+                    ' Changing its format would let tasks be imported twice.
+                    rs.Parameters.Add(New SqlCeParameter("@OID", CInt(tsk.ItemId.ToString)))
+
+                    rs.Parameters.Add(New SqlCeParameter("@Cat", Me.dtvListName.Items(0).Value.ToString))
+                    rs.Parameters.Add(New SqlCeParameter("@Note", tsk.Body))
+                    rs.ExecuteNonQuery()
+                    rs.Dispose()
                 End If
 
-                If tsk.DueDate = #12:00:00 AM# Then
-                    rs.Parameters.Add(New SqlCeParameter("@Ends", SqlTypes.SqlDateTime.MinValue.Value))
-                Else
-                    rs.Parameters.Add(New SqlCeParameter("@Ends", tsk.DueDate))
-                End If
-
-                If tsk.Complete = True Then
-                    ' Completion is stored as 1 or 0 in fldBilled.
-                    rs.Parameters.Add(New SqlCeParameter("@Billed", 1))
-                Else
-                    rs.Parameters.Add(New SqlCeParameter("@Billed", 0))
-                End If
-                If tsk.DateCompleted = #12:00:00 AM# Then
-                    rs.Parameters.Add(New SqlCeParameter("@Finish", SqlTypes.SqlDateTime.MinValue.Value))
-                Else
-                    rs.Parameters.Add(New SqlCeParameter("@Finish", tsk.DateCompleted))
-                End If
-
-                ' This integer is what LoadData matches against fldOID to hide imported tasks.
-                ' Changing its format would let tasks be imported twice.
-                rs.Parameters.Add(New SqlCeParameter("@OID", CInt(tsk.ItemId.ToString)))
-
-                rs.Parameters.Add(New SqlCeParameter("@Cat", Me.dtvListName.Items(0).Value.ToString))
-                rs.Parameters.Add(New SqlCeParameter("@Note", tsk.Body))
-                rs.ExecuteNonQuery()
-                rs.Dispose()
-            End If
-
-        Next
-        modMain.TaskEventEnabled = True
-        Cursor.Current = Cursors.Default
+            Next
+        Catch ex As Exception
+            ' A failed insert ends the import; the tasks imported before it stay imported.
+            If rs IsNot Nothing Then rs.Dispose()
+            MessageBox.Show(ex.Message, modMain.int_pW_LanguageText.getMessage("msgCapt_Error"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            Return False
+        Finally
+            modMain.TaskEventEnabled = True
+            Cursor.Current = Cursors.Default
+        End Try
         Return True
     End Function
 
@@ -265,13 +278,13 @@ Public Class frm_TaskImport
     End Class
 
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
-        ' The screen reloads after a save so the tasks just imported disappear. LoadData disables
-        ' the button again if nothing is left.
+        ' The screen reloads after a save, also a failed one, so the tasks just imported
+        ' disappear. LoadData disables the button again if nothing is left.
         If SaveData() = True Then
             LoadData()
             Cursor.Current = Cursors.Default
         Else
-
+            LoadData()
         End If
     End Sub
 

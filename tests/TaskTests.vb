@@ -43,6 +43,14 @@ Public Class TaskTests
         Return t.ItemId.Value
     End Function
 
+    ' The task goes from the store without a word to the program.
+    Private Sub Forget(ByVal id As Integer)
+        Dim doc As New Xml.XmlDocument, store As String = Path.Combine(Program.Folder, "tasks.xml")
+        doc.Load(store)
+        doc.DocumentElement.RemoveChild(doc.SelectSingleNode("/tasks/task[id='" & id & "']"))
+        doc.Save(store)
+    End Sub
+
     Private Function Row(ByVal item As String) As Resco.Controls.Row
         For Each r As Resco.Controls.Row In modMain.frmMain.ladvList.DataRows
             If r.TemplateIndex = 2 AndAlso r(1).ToString = item Then Return r
@@ -95,6 +103,12 @@ Public Class TaskTests
         Program.Run(AddressOf OpenTasksDialog, Tick(False, False, False))
         Assert.That(Program.Count("tblListContent WHERE fldOID = 0"), [Is].EqualTo(3))
         Assert.That(Tasks(), [Is].Empty)
+    End Sub
+
+    <Test> Public Sub UntickingAnItemWhoseTaskIsGoneUnlinksIt()
+        Prepare(Del, 1, "Apples")
+        Program.Run(Sub(m) Forget(1), AddressOf OpenTasksDialog, Tick(False))
+        Assert.That(Oid("Apples"), [Is].EqualTo(0))
     End Sub
 
     <Test> Public Sub TasksDialogOpensOnTheTappedList()
@@ -199,6 +213,28 @@ Public Class TaskTests
                     AddressOf OpenTaskImport, Program.Reply("msgInf_NoListForImport", "OK"), check)
     End Sub
 
+    <Test> Public Sub TaskImportOfATaskGoneMeanwhileSaysSoKeepsTheRestAndReloads()
+        Prepare(Unlink, 0)
+        Store("Call Bob", False)
+        Dim rent As Integer = Store("Pay rent", False)
+        Program.Run(AddressOf OpenTaskImport,
+                    Sub(d)
+                        Dim f As frm_TaskImport = CType(d, frm_TaskImport)
+                        CType(f.dtvItems.Items(0), Resco.Controls.ItemCheckBox).Checked = True
+                        CType(f.dtvItems.Items(1), Resco.Controls.ItemCheckBox).Checked = True
+                        TaskOf(rent).Delete()
+                        Program.Later(d, Sub() f.cmdSave.PerformClick())
+                    End Sub,
+                    Sub(box) Program.Answer(box, "OK"),
+                    Program.Reply("msgInf_NoTasksForImport", "OK"),
+                    Sub(d)
+                        Assert.That(modMain.TaskEventEnabled)
+                        Program.Press(CType(d, frm_TaskImport).tbarMain, 0)
+                    End Sub)
+        Assert.That(Program.Scalar("SELECT fldItem FROM tblListContent"), [Is].EqualTo("Call Bob"))
+        Assert.That(Program.Count("tblListContent"), [Is].EqualTo(1))
+    End Sub
+
     ' Job 12
     <Test> Public Sub StartSyncTakesChangedTasksAndDeletesItemsOfDeletedTasks()
         Prepare(Del, 2, "Apples", "Bread", "Milk")
@@ -223,11 +259,7 @@ Public Class TaskTests
                         Dim watch As New Timer With {.Interval = 1}
                         AddHandler watch.Tick, Sub() shown = shown Or modMain.frmMain.pnlSyncOut.Visible
                         watch.Start()
-                        ' The task goes from the store without a word to the program.
-                        Dim doc As New Xml.XmlDocument, store As String = Path.Combine(Program.Folder, "tasks.xml")
-                        doc.Load(store)
-                        doc.DocumentElement.RemoveChild(doc.SelectSingleNode("/tasks/task[id='1']"))
-                        doc.Save(store)
+                        Forget(1)
                         modMain.frmMain.sysMenuData.PerformClick()
                         Program.Tap(modMain.frmMain.advL_MenuSys, 2, 1)
                         watch.Dispose()
