@@ -44,18 +44,24 @@ Public Class cls_Exchange
             ' show lists
             frmMain.cmdChoiceBack.PerformClick()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
     ''' <summary>
     ''' Copies each staging row into categories, lists and list content, optionally as an Outlook
-    ''' task, and then empties tblExchange.
+    ''' task, and then empties tblExchange. All of it is one transaction: when a row fails, the rows
+    ''' before it are rolled back and their tasks deleted, tblExchange keeps every row for the next
+    ''' sync, and the error is shown.
     ''' </summary>
     Public Sub UpdateExchangedata()
+        Dim myReader As SqlCeDataReader = Nothing
+        Dim madeTasks As New List(Of Integer)
+        Dim trans As SqlCeTransaction = intConDatabase.BeginTransaction()
         Try
             Dim strCp As String = "SELECT * FROM tblExchange"
             Dim curCmd As New SqlCeCommand(strCp, intConDatabase)
-            Dim myReader As SqlCeDataReader = curCmd.ExecuteReader()
+            myReader = curCmd.ExecuteReader()
             While (myReader.Read() = True)
                 ' write missing category
                 strCp = "SELECT fldCatName FROM tblCategory WHERE fldCatName = '" & myReader("fldCatName").ToString.Replace("'", "''") & "'"
@@ -119,6 +125,7 @@ Public Class cls_Exchange
                     OutTask.Importance = myReader("fldPriority")
                     OutTask.Body = myReader("fldNote").ToString
                     OutTask.Update()
+                    madeTasks.Add(OutTask.ItemId.Value)
                     If myReader("fldChecked") = 0 Then
                         OutTask.Complete = False
                     Else
@@ -174,8 +181,16 @@ Public Class cls_Exchange
             Dim curDeleteRec As New SqlCeCommand(strCp, intConDatabase)
             curDeleteRec.ExecuteNonQuery()
             curDeleteRec.Dispose()
+            trans.Commit()
         Catch ex As Exception
+            If myReader IsNot Nothing Then myReader.Close()
+            trans.Rollback()
+            For Each intTaskID As Integer In madeTasks
+                clsTask.DelTask(intTaskID)
+            Next
+            MessageBox.Show(ex.Message)
         End Try
+        trans.Dispose()
     End Sub
 
 End Class

@@ -114,6 +114,31 @@ Public Class ExchangeTests
         Assert.That(task.DueDate, [Is].EqualTo(#12/17/2026#))
     End Sub
 
+    <Test> Public Sub ARowThatFailsImportsNothingShowsTheErrorAndKeepsTheRowsForTheNextSync()
+        Dim shown As String = Nothing
+        Program.Run(
+            Sub(main)
+                ' The error box opens inside this step, where the steps' own timer does not tick.
+                Dim answer As New Timer With {.Interval = 100}
+                AddHandler answer.Tick, Sub()
+                                            shown = Program.MessageText(Program.TopForm())
+                                            If shown IsNot Nothing Then answer.Dispose() : Program.Answer(Program.TopForm(), "OK")
+                                        End Sub
+                answer.Start()
+                Sync({"Home", "Groceries", "Milk", Nothing, Nothing, True}, {"Home", "Groceries", "Eggs", DBNull.Value})
+                answer.Dispose()
+                Assert.That(shown, [Is].Not.Null, "the error is shown")
+                Assert.That(Program.Count("tblListContent"), [Is].EqualTo(0))
+                Assert.That(Program.Count("tblExchange"), [Is].EqualTo(2))
+                Program.Execute("UPDATE tblExchange SET fldStarts = @p0 WHERE fldItem = 'Eggs'", #12/17/2026#)
+                Sync()
+                Assert.That(Program.Count("tblListContent WHERE fldItem = 'Milk'"), [Is].EqualTo(1))
+                Assert.That(Program.Count("tblListContent WHERE fldItem = 'Eggs'"), [Is].EqualTo(1))
+                Assert.That(Program.Count("tblExchange"), [Is].EqualTo(0))
+                Assert.That(File.ReadAllText(Path.Combine(Program.Folder, "tasks.xml")).Split({"<task>"}, StringSplitOptions.None).Length - 1, [Is].EqualTo(1), "one task")
+            End Sub)
+    End Sub
+
     <Test> Public Sub ASyncOnTheListsScreenShowsWhatItImported()
         Program.Run(
             Sub(main)
