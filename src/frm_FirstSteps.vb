@@ -425,7 +425,8 @@ Public Class frm_FirstSteps
         End If
 
         'fullfill rules for dates: startdate can not be smaller than enddate nad one breaks the other if broken
-        If TypeOf e.item Is Resco.Controls.ItemDateTime Then
+        ' The finish date (item 3) follows the status and takes no part, so reopening keeps the dates.
+        If TypeOf e.item Is Resco.Controls.ItemDateTime AndAlso e.Index < 3 Then
             'check whether 'none' or date given
             If e.item.Value = Resco.Controls.ItemDateTime.NoneDateTime Then
                 ' Setting either date to none clears both, so a single remaining date is never
@@ -495,6 +496,7 @@ Public Class frm_FirstSteps
                 PlayMenuSound(Soundtype.MenuPopUp)
                 'open frmHelp and load help
                 frm.ShowDialog()
+                frm.Dispose()
         End Select
 
     End Sub
@@ -533,7 +535,7 @@ Public Class frm_FirstSteps
                 'he is probably filling form with real data
                 'check which section to jump to and write existing data
 
-                Dim sCmd As New SqlCeCommand
+                Dim sCmd As SqlCeCommand
 
                 ' Inserts only what is still missing for the step reached. Steps that were already
                 ' saved are not written again; the missing entries get the demo names or the names
@@ -547,7 +549,7 @@ Public Class frm_FirstSteps
 
                         sCmd = New SqlCeCommand(sCmdTxt, intConDatabase)
                         sCmd.ExecuteNonQuery()
-
+                        sCmd.Dispose()
 
                         sCmdTxt = "INSERT INTO tblListContent (fldListName, fldItem, fldCat) VALUES ('"
                         sCmdTxt = sCmdTxt & sDemoList.Replace("'", "''") & "', '"
@@ -582,6 +584,7 @@ Public Class frm_FirstSteps
 
                         sCmd = New SqlCeCommand(sCmdTxt, intConDatabase)
                         sCmd.ExecuteNonQuery()
+                        sCmd.Dispose()
 
                         sCmdTxt = ""
                         sCmdTxt = sCmdTxt & "INSERT INTO tblLists (fldListName, fldCat) VALUES ('"
@@ -590,7 +593,7 @@ Public Class frm_FirstSteps
 
                         sCmd = New SqlCeCommand(sCmdTxt, intConDatabase)
                         sCmd.ExecuteNonQuery()
-
+                        sCmd.Dispose()
 
                         sCmdTxt = "INSERT INTO tblListContent (fldListName, fldItem, fldCat) VALUES ('"
                         sCmdTxt = sCmdTxt & sDemoList.Replace("'", "''") & "', '"

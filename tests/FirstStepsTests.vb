@@ -38,6 +38,9 @@ Public Class FirstStepsTests
                 Assert.That(a.lblHeader_Edit.Text, [Is].EqualTo(Program.Text("lbl_Header_EditItem")))
                 a.detViewInsEdit.Items(0).Value = "Milk"
                 a.detViewInsEditDetails.Items(1).Value = New Date(2026, 12, 22)
+                ' done, then open again: the finish date goes, the dates stay
+                CType(a.detViewInsEditDetails.Items(2), Resco.Controls.ItemComboBox).SelectedIndex = 1
+                CType(a.detViewInsEditDetails.Items(2), Resco.Controls.ItemComboBox).SelectedIndex = 0
                 ListTests.AssertTexts(a)
                 Program.Press(a.tbarMain, 1)
             End Sub,
