@@ -132,6 +132,7 @@ Public Class frm_Info
                 Dim fh As New frm_Help(frm_Help.HelpType.Register)
                 PlayMenuSound(modMain.Soundtype.MenuPopUp)
                 fh.ShowDialog()
+                fh.Dispose()
                 
         End Select
     End Sub

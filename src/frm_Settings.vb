@@ -125,10 +125,17 @@ Public Class frm_Settings
             ' The size is stored as text, for example "-2" for the smallest size.
             rs.Parameters.AddWithValue("@Add2", CStr(wkFontSize))
             rs.Parameters.AddWithValue("@Add3", strComplete)
-            rs.ExecuteNonQuery()
+            Try
+                rs.ExecuteNonQuery()
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
+                Return False
+            Finally
+                rs.Dispose()
+            End Try
 
             ' The in-memory settings change only after ExecuteNonQuery returns. If the update
-            ' throws, they keep their old values.
+            ' throws, the error is shown and they keep their old values.
             setAutoTask = CType(.Items("chbxAutoTask"), ResCo.Controls.ItemCheckBox).Checked
             setDelItemByTask = CType(.Items("chbxDelTask"), ResCo.Controls.ItemCheckBox).Checked
             swShowDetails = CType(.Items("chbxShowDetails"), ResCo.Controls.ItemCheckBox).Checked
@@ -162,6 +169,7 @@ Public Class frm_Settings
                 Call PlayMenuSound(Soundtype.MenuPopUp)
 
                 frmHelp.ShowDialog()
+                frmHelp.Dispose()
                 ' DialogResult is left unchanged, so the settings form stays open after help
                 ' closes.
                 Exit Sub
