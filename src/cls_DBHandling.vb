@@ -78,12 +78,12 @@ Public Class int_pW_DatabaseHandling
     ''' While swDBEventEnabled is set, a broken or closed connection is opened again, so the shared
     ''' connection stays usable.
     ''' </summary>
-    Private Sub OnStatusChanged(ByVal sender As Object, ByVal e As StateChangeEventArgs) Handles conDatabase.StateChange
+    Private Sub OnStatusChanged(ByVal sender As Object, ByVal e As StateChangeEventArgs)
         If swDBEventEnabled Then
             If conDatabase.State = ConnectionState.Broken Then
                 conDatabase.Close()
-
-                conDatabase.Open()
+                ' Close raises this event again, which has opened it already.
+                If conDatabase.State = ConnectionState.Closed Then conDatabase.Open()
 
 
             ElseIf conDatabase.State = ConnectionState.Closed Then
@@ -105,8 +105,8 @@ Public Class int_pW_DatabaseHandling
             End If
         End If
         ' The handler is attached only after connectDataBase, because that method replaces
-        ' conDatabase with a new connection object.
-        InitHandler()
+        ' conDatabase with a new connection object; without a database there is none.
+        If conDatabase IsNot Nothing Then InitHandler()
     End Sub
     Private Sub InitHandler()
         AddHandler conDatabase.StateChange, AddressOf OnStatusChanged
@@ -233,7 +233,7 @@ Public Class int_pW_DatabaseHandling
             ' On an SQL error the partial file is deleted, so the next start creates the database
             ' again instead of opening an incomplete one.
             MessageBox.Show(ex.Message)
-            conDatabase.Close()
+            If conDatabase IsNot Nothing Then conDatabase.Close()
             System.IO.File.Delete(AppPath() & "\dbCheckIt.sdf")
             Return False
         End Try
