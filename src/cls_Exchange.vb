@@ -61,27 +61,32 @@ Public Class cls_Exchange
         Try
             Dim strCp As String = "SELECT * FROM tblExchange"
             Dim curCmd As New SqlCeCommand(strCp, intConDatabase)
+            curCmd.Transaction = trans
             myReader = curCmd.ExecuteReader()
             While (myReader.Read() = True)
                 ' write missing category
                 strCp = "SELECT fldCatName FROM tblCategory WHERE fldCatName = '" & myReader("fldCatName").ToString.Replace("'", "''") & "'"
                 Dim curSel As New SqlCeCommand(strCp, intConDatabase)
+                curSel.Transaction = trans
                 ' ExecuteScalar returns Nothing when no row matches, so a category is inserted
                 ' only once, however often it is imported.
                 If curSel.ExecuteScalar Is Nothing Then
                     strCp = "INSERT INTO tblCategory (fldCatName) VALUES ('" & myReader("fldCatName").ToString.Replace("'", "''") & "')"
                     Dim newCat As New SqlCeCommand(strCp, intConDatabase)
+                    newCat.Transaction = trans
                     newCat.ExecuteNonQuery()
                 End If
                 ' write missing list
                 strCp = "SELECT fldListName FROM tblLists WHERE fldCat = '" & myReader("fldCatName").ToString.Replace("'", "''") & "'"
                 strCp = strCp & " AND fldListName = '" & myReader("fldListName").ToString.Replace("'", "''") & "'"
                 Dim curSel2 As New SqlCeCommand(strCp, intConDatabase)
+                curSel2.Transaction = trans
                 If curSel2.ExecuteScalar Is Nothing Then
                     strCp = "INSERT INTO tblLists (fldCat, fldListName) VALUES ('"
                     strCp = strCp & myReader("fldCatName").ToString.Replace("'", "''") & "', '"
                     strCp = strCp & myReader("fldListName").ToString.Replace("'", "''") & "')"
                     Dim newCat As New SqlCeCommand(strCp, intConDatabase)
+                    newCat.Transaction = trans
                     newCat.ExecuteNonQuery()
                 End If
                 ' write Outlook task
@@ -171,6 +176,7 @@ Public Class cls_Exchange
                 strCp = strCp & intID & ", '"
                 strCp = strCp & myReader("fldNote").ToString.Replace("'", "''") & "')"
                 Dim curWriteRec As New SqlCeCommand(strCp, intConDatabase)
+                curWriteRec.Transaction = trans
                 curWriteRec.ExecuteNonQuery()
                 curWriteRec.Dispose()
             End While
@@ -179,6 +185,7 @@ Public Class cls_Exchange
             ' delete staging table
             strCp = "DELETE FROM tblExchange"
             Dim curDeleteRec As New SqlCeCommand(strCp, intConDatabase)
+            curDeleteRec.Transaction = trans
             curDeleteRec.ExecuteNonQuery()
             curDeleteRec.Dispose()
             trans.Commit()

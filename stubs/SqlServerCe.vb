@@ -171,7 +171,6 @@ Namespace System.Data.SqlServerCe
         Public Property Transaction As SqlCeTransaction ' kept only: every command already runs in the connection's open transaction
         Public Property CommandText As String
         Public Property CommandType As CommandType = CommandType.Text
-        Public Property Transaction As SqlCeTransaction ' kept only: every command runs inside the open transaction
         Public ReadOnly Property Parameters As New SqlCeParameterCollection
 
         Public Sub New()
