@@ -56,7 +56,7 @@ Public Class frm_Enter
     Private lstDueDate As Date
 #End Region
 
-    Private Sub frm_Articles_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm_Enter_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Notwendige Buttons hinzufügen
         modMain.MakeToolbar(tbarMain, modMain.tbarType.dialog)
 

@@ -45,7 +45,7 @@ Public Class frm_FirstSteps
 
 #End Region
 
-    Private Sub frm_Articles_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Private Sub frm_FirstSteps_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles MyBase.Load
 
         'load visual objects
@@ -507,7 +507,7 @@ Public Class frm_FirstSteps
     ''' or go back. On accept it saves the current step and advances by cancelling the close, until
     ''' the task step, where the form really closes.
     ''' </summary>
-    Private Sub frm_Enter_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
+    Private Sub frm_FirstSteps_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
 
         Dim swCancel As DialogResult
         Dim sCmdTxt As String

@@ -35,7 +35,7 @@ Public Class frm_Help
     Private Help As HelpType
 #End Region
 #Region "Formprocedures"
-    Private Sub frm_Articles_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm_Help_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This resets any wait cursor still showing while the form loads.
         Cursor.Current = System.Windows.Forms.Cursors.Default
         ' The dialog takes no typed input, so the soft input panel is closed if the calling screen

@@ -465,14 +465,14 @@ Partial Public Class frm_Main
         End If
     End Sub
 
-    Private Sub pnlShopCart_Click(sender As Object, e As EventArgs) Handles pnlMainControl.Click
+    Private Sub pnlMainControl_Click(sender As Object, e As EventArgs) Handles pnlMainControl.Click
         If Me.advL_MenuSys.Visible = True Then
             Me.advL_MenuSys.Visible = False
             wkMenuIndex = MenuType.None
         End If
     End Sub
 
-    Private Sub ladvCart_Click(sender As Object, e As EventArgs) Handles ladvList.Click
+    Private Sub ladvList_Click(sender As Object, e As EventArgs) Handles ladvList.Click
         If Me.advL_MenuSys.Visible = True Then
             Me.advL_MenuSys.Visible = False
             wkMenuIndex = MenuType.None

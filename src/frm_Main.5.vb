@@ -16,7 +16,7 @@ Partial Public Class frm_Main
     ''' tapped cell. Items are always located by list name, item text and the current category, so
     ''' every row sharing all three is changed together.
     ''' </summary>
-    Private Sub ladvCart_CellClick(ByVal sender As Object, ByVal e As Resco.Controls.CellEventArgs) Handles ladvList.CellClick
+    Private Sub ladvList_CellClick(ByVal sender As Object, ByVal e As Resco.Controls.CellEventArgs) Handles ladvList.CellClick
 
         Select Case e.DataRow.CurrentTemplateIndex
 

@@ -7,7 +7,7 @@ Public Class frm_Settings
 
     Private swLoaded As Boolean = False
 
-    Private Sub frm_Articles_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm_Settings_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Call MakeToolbar(Me.tbarMain, tbarType.dialog)
 
@@ -178,7 +178,7 @@ Public Class frm_Settings
 
     End Sub
 
-    Private Sub frm_Articles_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub frm_Settings_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
         If Me.SIP.Enabled = True Then Me.SIP.Enabled = False
 

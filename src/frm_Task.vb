@@ -24,7 +24,7 @@ Public Class frm_Task : Inherits System.Windows.Forms.Form
 
 #Region "frm Procedures"
 
-    Private Sub frm_Articles_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm_Task_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MakeToolbar(tbarMain, tbarType.dialog)
         Call SetCaptions()
 
@@ -288,7 +288,7 @@ Public Class frm_Task : Inherits System.Windows.Forms.Form
 
     End Sub
 
-    Private Sub frm_Articles_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub frm_Task_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
         If SIPtask.Enabled = True Then
             SIPtask.Enabled = False

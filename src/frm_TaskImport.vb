@@ -15,7 +15,7 @@ Public Class frm_TaskImport
         InitializeComponent()
     End Sub
 
-    Private Sub frm_Articles_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm_TaskImport_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         modMain.MakeToolbar(tbarMain, modMain.tbarType.choice)
         ' Button 1 is the toolbar's save button. Importing is done with cmdSave instead.
         tbarMain.Buttons(1).Visible = False 'Bild IDX24=SAVE
@@ -221,7 +221,7 @@ Public Class frm_TaskImport
 
     End Sub
 
-    Private Sub frm_Articles_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub frm_TaskImport_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         If SIPtask.Enabled Then SIPtask.Enabled = False
         ' Any close other than Cancel runs SaveData, including toolbar button 1, which sets OK, so
         ' the ticked tasks are imported on the way out.
