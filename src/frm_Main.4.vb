@@ -44,9 +44,9 @@ Partial Public Class frm_Main
                     Dim wkRow As New Resco.Controls.Row(0, 1, 9)
                     wkRow(ColumnList.ListName) = wkSQLDR("fldListName").ToString
                     wkRow(ColumnList.CompletedImg) = 18
-                    wkRow(ColumnList.CategortyImg) = 6
+                    wkRow(ColumnList.AddItemImg) = 6
                     wkRow(ColumnList.ListImg) = 7
-                    wkRow(ColumnList.CartImg) = 8
+                    wkRow(ColumnList.DeleteImg) = 8
                     ' Two counts per list: the first counts only rows with fldBilled = 0 (open)
                     ' and the second counts all rows. Both are shown with a localized label, for
                     ' example "3 " plus lbl_Open.
@@ -59,7 +59,7 @@ Partial Public Class frm_Main
                     wkSQLCmdCount.CommandText = wkSQLText
                     wkRow(ColumnList.CompletedSumAll) = wkSQLCmdCount.ExecuteScalar.ToString & " " & int_pW_LanguageText.getMessage("lbl_SumCount")
                     wkSQLCmdCount.Dispose()
-                    wkRow(ColumnList.ManageCart) = 22
+                    wkRow(ColumnList.TaskImg) = 22
                     ladvList.DataRows.Add(wkRow)
                 Loop
                 wkSQLDR.Close()

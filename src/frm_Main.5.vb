@@ -23,19 +23,19 @@ Partial Public Class frm_Main
             Case 0 'Data is List
 
 
-                If e.CellIndex = 2 Then  'Goto List
+                If e.CellIndex = ColumnList.CompletedImg Then  'Goto List
 
                     ' -1 records that the jump came from a collapsed row. The Case 1 branch stores
                     ' the row index instead.
                     cmdChoiceBack.Tag = -1
 
-                    wkCurrListName = e.DataRow(1)
+                    wkCurrListName = e.DataRow(ColumnList.ListName)
                     wkCurrSection = Sections.ToDos
                     ShowPanels()
 
-                ElseIf e.CellIndex = 3 Then 'Add new Item
+                ElseIf e.CellIndex = ColumnList.AddItemImg Then 'Add new Item
 
-                    wkCurrListName = e.DataRow(1)
+                    wkCurrListName = e.DataRow(ColumnList.ListName)
 
                     ' The count covers every row of tblListContent, across all lists and
                     ' categories. With 3 or more items anywhere, no further item can be added
@@ -68,17 +68,17 @@ Partial Public Class frm_Main
                     If SIP.Enabled Then
                         SIP.Enabled = False
                     End If
-                ElseIf e.CellIndex = 4 Then  'Rename List
+                ElseIf e.CellIndex = ColumnList.ListImg Then  'Rename List
 
                     Cursor.Current = Cursors.WaitCursor
-                    wkCurrListName = e.DataRow(1)
+                    wkCurrListName = e.DataRow(ColumnList.ListName)
                     Dim wkEnter As New frm_Enter(frm_Enter.SectType.List, True, , wkCurrListName)
                     If wkEnter.ShowDialog = 1 Then
                         LoadChoiceData()
                     End If
                     wkEnter.Dispose()
 
-                ElseIf e.CellIndex = 5 Then  'Delete List
+                ElseIf e.CellIndex = ColumnList.DeleteImg Then  'Delete List
 
                     If MessageBox.Show(int_pW_LanguageText.getMessage("msgQ_DelList"), int_pW_LanguageText.getMessage("msgCapt_Delete"), MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = DialogResult.Yes Then
                         ' Stays False while the linked Outlook tasks are removed, and is set back
@@ -91,7 +91,7 @@ Partial Public Class frm_Main
                         ' Tasks go first because their OIDs are only known from the item rows.
                         ' Once tblListContent is cleared, the links can't be found. fldOID = 0
                         ' marks an item with no task.
-                        sqlStr = "SELECT * FROM tblListContent WHERE fldListName = '" & e.DataRow(1).ToString.Replace("'", "''") & "'"
+                        sqlStr = "SELECT * FROM tblListContent WHERE fldListName = '" & e.DataRow(ColumnList.ListName).ToString.Replace("'", "''") & "'"
                         sqlStr = sqlStr & "AND fldCat = '" & wkCurrCat.Replace("'", "''") & "' AND NOT fldOID = 0"
                         sqlCom = New SqlCeCommand(sqlStr, intConDatabase)
                         sqlRead = sqlCom.ExecuteReader
@@ -103,11 +103,11 @@ Partial Public Class frm_Main
                         TaskEventEnabled = True
                         ' Items are deleted before the list row, both limited to the current
                         ' category.
-                        sqlStr = "DELETE FROM tblListContent WHERE fldListName = '" & e.DataRow(1).ToString.Replace("'", "''") & "'"
+                        sqlStr = "DELETE FROM tblListContent WHERE fldListName = '" & e.DataRow(ColumnList.ListName).ToString.Replace("'", "''") & "'"
                         sqlStr = sqlStr & " AND fldCat = '" & wkCurrCat.Replace("'", "''") & "'"
                         sqlCom = New SqlCeCommand(sqlStr, intConDatabase)
                         sqlCom.ExecuteNonQuery()
-                        sqlStr = "DELETE FROM tblLists WHERE fldListName = '" & e.DataRow(1).ToString.Replace("'", "''") & "'"
+                        sqlStr = "DELETE FROM tblLists WHERE fldListName = '" & e.DataRow(ColumnList.ListName).ToString.Replace("'", "''") & "'"
                         sqlStr = sqlStr & " AND fldCat = '" & wkCurrCat.Replace("'", "''") & "'"
                         sqlCom = New SqlCeCommand(sqlStr, intConDatabase)
                         sqlCom.ExecuteNonQuery()
@@ -137,7 +137,7 @@ Partial Public Class frm_Main
 
                     ' From here the list's items are inserted as template 2 rows directly below
                     ' it.
-                    wkCurrListName = e.DataRow(1).ToString
+                    wkCurrListName = e.DataRow(ColumnList.ListName).ToString
                     Dim sqlStr As String = "SELECT * FROM tblListContent WHERE fldListName = '" & wkCurrListName.Replace("'", "''") & "'"
                     ' Each row is inserted at wkRow + 1, so read order is reversed on screen. Read
                     ' order Milk(0), Eggs(2), Bread(2) is displayed as Bread, Eggs, Milk: priority
@@ -222,16 +222,16 @@ Partial Public Class frm_Main
             Case 1 'Data is ToDo
 
 
-                If e.CellIndex = 2 Then 'Goto Liste
+                If e.CellIndex = ColumnList.CompletedImg Then 'Goto Liste
 
-                    wkCurrListName = e.DataRow(1)
+                    wkCurrListName = e.DataRow(ColumnList.ListName)
                     ' Keeps this row's index so the list can be returned to in its expanded state.
                     cmdChoiceBack.Tag = e.RowIndex
 
                     wkCurrSection = Sections.ToDos
                     ShowPanels()
 
-                ElseIf e.CellIndex = 3 Then 'Add new Item
+                ElseIf e.CellIndex = ColumnList.AddItemImg Then 'Add new Item
 
 
                     ' Captured before LoadChoiceData rebuilds the rows. The rebuild drops all
@@ -239,7 +239,7 @@ Partial Public Class frm_Main
                     ' relies on the rebuild keeping the list at the same position.
                     Dim wkRowIndex As Integer = e.RowIndex
 
-                    wkCurrListName = e.DataRow(1)
+                    wkCurrListName = e.DataRow(ColumnList.ListName)
 
                     If Not License.REGISTERED Then
                         Dim sqlStr As String = "SELECT COUNT(*) AS SumItems FROM tblListContent"
@@ -261,7 +261,7 @@ Partial Public Class frm_Main
                         ' Reselecting restores the expanded state that the rebuild removed. The
                         ' items are then read again so the new one appears.
                         ladvList.DataRows(wkRowIndex).Selected = True
-                        wkCurrListName = e.DataRow(1).ToString
+                        wkCurrListName = e.DataRow(ColumnList.ListName).ToString
                         Dim sqlStr As String = "SELECT * FROM tblListContent WHERE fldListName = '" & wkCurrListName.Replace("'", "''") & "'"
                         sqlStr = sqlStr & " AND fldCat = '" & wkCurrCat.Replace("'", "''") & "' ORDER BY fldPriority ASC, fldItem DESC"
                         Dim sqlCom As New SqlCeCommand(sqlStr, intConDatabase)
@@ -332,13 +332,13 @@ Partial Public Class frm_Main
                     If SIP.Enabled Then
                         SIP.Enabled = False
                     End If
-                ElseIf e.CellIndex = 4 Then  'Rename List
+                ElseIf e.CellIndex = ColumnList.ListImg Then  'Rename List
 
                     ' The rebuild can move the list, so its row is found again by its name; it
                     ' stays -1 when the list has moved to another folder.
                     Dim wkRowIndex As Integer = -1
                     Cursor.Current = Cursors.WaitCursor
-                    wkCurrListName = e.DataRow(1)
+                    wkCurrListName = e.DataRow(ColumnList.ListName)
                     Dim wkEnter As New frm_Enter(frm_Enter.SectType.List, True, , wkCurrListName)
                     If wkEnter.ShowDialog = 1 Then
                         LoadChoiceData()
@@ -347,7 +347,7 @@ Partial Public Class frm_Main
                         ' collapsed, as it does when the list has moved to another folder.
                         Try
                             For Each wkRowScan As Resco.Controls.Row In ladvList.DataRows
-                                If wkRowScan(1) = wkCurrListName And wkEnter.detViewInsEditDetails.Items(2).Value = wkCurrCat Then wkRowIndex = ladvList.DataRows.IndexOf(wkRowScan)
+                                If wkRowScan(ColumnList.ListName) = wkCurrListName And wkEnter.detViewInsEditDetails.Items(2).Value = wkCurrCat Then wkRowIndex = ladvList.DataRows.IndexOf(wkRowScan)
                             Next
                             ladvList.DataRows(wkRowIndex).Selected = True
 
@@ -423,7 +423,7 @@ Partial Public Class frm_Main
                     If SIP.Enabled Then
                         SIP.Enabled = False
                     End If
-                ElseIf e.CellIndex = 5 Then  'Delete List
+                ElseIf e.CellIndex = ColumnList.DeleteImg Then  'Delete List
 
                     If MessageBox.Show(int_pW_LanguageText.getMessage("msgQ_DelList"), int_pW_LanguageText.getMessage("msgCapt_Delete"), MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = DialogResult.Yes Then
                         TaskEventEnabled = False
@@ -431,7 +431,7 @@ Partial Public Class frm_Main
                         Dim sqlStr As String
                         Dim sqlCom As SqlCeCommand
                         Dim sqlRead As SqlCeDataReader
-                        sqlStr = "SELECT * FROM tblListContent WHERE fldListName = '" & e.DataRow(1).ToString.Replace("'", "''") & "'"
+                        sqlStr = "SELECT * FROM tblListContent WHERE fldListName = '" & e.DataRow(ColumnList.ListName).ToString.Replace("'", "''") & "'"
                         sqlStr = sqlStr & " AND fldCat = '" & wkCurrCat.Replace("'", "''") & "' AND NOT fldOID = 0"
                         sqlCom = New SqlCeCommand(sqlStr, intConDatabase)
                         sqlRead = sqlCom.ExecuteReader
@@ -441,23 +441,23 @@ Partial Public Class frm_Main
                         sqlRead.Close()
                         sqlRead.Dispose()
                         TaskEventEnabled = True
-                        sqlStr = "DELETE FROM tblListContent WHERE fldListName = '" & e.DataRow(1).ToString.Replace("'", "''") & "'"
+                        sqlStr = "DELETE FROM tblListContent WHERE fldListName = '" & e.DataRow(ColumnList.ListName).ToString.Replace("'", "''") & "'"
                         sqlStr = sqlStr & " AND fldCat = '" & wkCurrCat.Replace("'", "''") & "'"
                         sqlCom = New SqlCeCommand(sqlStr, intConDatabase)
                         sqlCom.ExecuteNonQuery()
-                        sqlStr = "DELETE FROM tblLists WHERE fldListName = '" & e.DataRow(1).ToString.Replace("'", "''") & "'"
+                        sqlStr = "DELETE FROM tblLists WHERE fldListName = '" & e.DataRow(ColumnList.ListName).ToString.Replace("'", "''") & "'"
                         sqlStr = sqlStr & " AND fldCat = '" & wkCurrCat.Replace("'", "''") & "'"
                         sqlCom = New SqlCeCommand(sqlStr, intConDatabase)
                         sqlCom.ExecuteNonQuery()
                         sqlCom.Dispose()
                         LoadChoiceData()
                     End If
-                ElseIf e.CellIndex = 8 Then 'Add/Edit Task
+                ElseIf e.CellIndex = ColumnList.TaskImg Then 'Add/Edit Task
 
                     ' Same capture-rebuild-refill sequence as for adding an item, with the list
                     ' name taken from the tapped row.
                     Dim wkRowIndex As Integer = e.RowIndex
-                    wkCurrListName = e.DataRow(1)
+                    wkCurrListName = e.DataRow(ColumnList.ListName)
                     Cursor.Current = Cursors.WaitCursor
                     Dim wkTask As New frm_Task
                     If wkTask.ShowDialog = 1 Then
@@ -625,7 +625,7 @@ Partial Public Class frm_Main
                         wkSqlStr &= e.DataRow(4).ToString.Replace("'", "''") & "'"
                         wkSqlStr &= " AND fldCat = '" & wkCurrCat.Replace("'", "''") & "' AND fldBilled = 0"
                         Dim cmdSql As New SqlCeCommand(wkSqlStr, intConDatabase)
-                        ladvList.SelectedRow(6) = cmdSql.ExecuteScalar.ToString & " " & int_pW_LanguageText.getMessage("lbl_Open")
+                        ladvList.SelectedRow(ColumnList.CompletedSumOpen) = cmdSql.ExecuteScalar.ToString & " " & int_pW_LanguageText.getMessage("lbl_Open")
                         cmdSql.Dispose()
                     End If
                 ElseIf e.CellIndex = 2 Then 'Edit Item
@@ -642,7 +642,7 @@ Partial Public Class frm_Main
                         For Each wkRowScan As Resco.Controls.Row In ladvList.DataRows
                             ' Finds the parent list row after LoadChoiceData. If no row matches,
                             ' wkRowCounter stays 0 and the first row is selected and filled.
-                            If wkRowScan(1) = wkCurrListName Then
+                            If wkRowScan(ColumnList.ListName) = wkCurrListName Then
                                 wkRowCounter = ladvList.DataRows.IndexOf(wkRowScan)
                                 Exit For
                             End If
@@ -734,11 +734,11 @@ Partial Public Class frm_Main
                             wkCommand = "SELECT COUNT(*) FROM tblListContent WHERE fldListName = '" & e.DataRow(4).ToString.Replace("'", "''") & "'"
                             wkCommand &= " AND fldCat = '" & wkCurrCat.Replace("'", "''") & "'"
                             cmdDel = New SqlCeCommand(wkCommand, intConDatabase)
-                            ladvList.SelectedRow(7) = cmdDel.ExecuteScalar.ToString & " " & int_pW_LanguageText.getMessage("lbl_SumCount")
+                            ladvList.SelectedRow(ColumnList.CompletedSumAll) = cmdDel.ExecuteScalar.ToString & " " & int_pW_LanguageText.getMessage("lbl_SumCount")
                             wkCommand = "SELECT COUNT(*) FROM tblListContent WHERE fldListName = '" & e.DataRow(4).ToString.Replace("'", "''") & "'"
                             wkCommand &= " AND fldCat = '" & wkCurrCat.Replace("'", "''") & "' AND fldBilled = 0"
                             cmdDel = New SqlCeCommand(wkCommand, intConDatabase)
-                            ladvList.SelectedRow(6) = cmdDel.ExecuteScalar.ToString & " " & int_pW_LanguageText.getMessage("lbl_Open")
+                            ladvList.SelectedRow(ColumnList.CompletedSumOpen) = cmdDel.ExecuteScalar.ToString & " " & int_pW_LanguageText.getMessage("lbl_Open")
                         End If
                         ' The UI row is removed last because the steps above still read its cells.
                         ladvList.DataRows.Remove(e.DataRow)

@@ -147,8 +147,8 @@ Partial Public Class frm_Main
                     ' Counters go to the selected row. If nothing is selected, the exception is
                     ' swallowed and the counters stay stale.
                     Dim wkRowDesc As Resco.Controls.Row = ladvList.SelectedRow
-                    wkRowDesc(6) = (CType(intOpen, String) + " " + int_pW_LanguageText.getMessage("lbl_Open"))
-                    wkRowDesc(7) = (CType(intSum, String) + " " + int_pW_LanguageText.getMessage("lbl_SumCount"))
+                    wkRowDesc(ColumnList.CompletedSumOpen) = intOpen & " " & int_pW_LanguageText.getMessage("lbl_Open")
+                    wkRowDesc(ColumnList.CompletedSumAll) = intSum & " " & int_pW_LanguageText.getMessage("lbl_SumCount")
                 Else
 
                     ' With setDelItemByTask set, the row stays visible and only its OID is

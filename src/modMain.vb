@@ -61,12 +61,12 @@ Public Module modMain
     Public Enum ColumnList
         ListName = 1
         CompletedImg = 2
-        CategortyImg = 3
+        AddItemImg = 3
         ListImg = 4
-        CartImg = 5
+        DeleteImg = 5
         CompletedSumOpen = 6
         CompletedSumAll = 7
-        ManageCart = 8
+        TaskImg = 8
     End Enum
 
     Public Sub Main()
