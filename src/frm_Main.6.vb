@@ -210,7 +210,7 @@ Partial Public Class frm_Main
             ' short layout, 1 or more gives the 240-wide tall one, and 0.75 or less gives the
             ' 320-wide one. For example, 240/320 = 0.75 falls to the 320 layout, while 200/240 =
             ' 0.83 gets the short one.
-            If Convert.ToDouble(Me.Height) / Convert.ToDouble(Me.Width) > 0.75 And Convert.ToDouble(Me.Height) / Convert.ToDouble(Me.Width) < 1 Then
+            If Me.Height / Me.Width > 0.75 And Me.Height / Me.Width < 1 Then
                 'SMALL
                 'Alle default-Size neu setzen
                 pnlChoiceMenu.Width = 240
@@ -233,44 +233,44 @@ Partial Public Class frm_Main
                 ' Template 2 holds item rows and template 1 holds list rows with the open/total
                 ' cells 6 and 7. Keep cell positions in step with the panel width set above.
                 With ladvList.Templates(0)
-                    .CellTemplates(1).Bounds() = New Rectangle(16, 1, 147, 16)
-                    .CellTemplates(2).Bounds() = New Rectangle(163, 1, 16, 16)
-                    .CellTemplates(3).Bounds() = New Rectangle(179, 1, 16, 16)
-                    .CellTemplates(4).Bounds() = New Rectangle(195, 1, 16, 16)
-                    .CellTemplates(5).Bounds() = New Rectangle(211, 1, 16, 16)
+                    .CellTemplates(1).Bounds = New Rectangle(16, 1, 147, 16)
+                    .CellTemplates(2).Bounds = New Rectangle(163, 1, 16, 16)
+                    .CellTemplates(3).Bounds = New Rectangle(179, 1, 16, 16)
+                    .CellTemplates(4).Bounds = New Rectangle(195, 1, 16, 16)
+                    .CellTemplates(5).Bounds = New Rectangle(211, 1, 16, 16)
                 End With
 
                 With ladvList.Templates(1)
-                    .CellTemplates(1).Bounds() = New Rectangle(16, 0, 147, 16)
-                    .CellTemplates(2).Bounds() = New Rectangle(163, 0, 16, 16)
-                    .CellTemplates(3).Bounds() = New Rectangle(179, 0, 16, 16)
-                    .CellTemplates(4).Bounds() = New Rectangle(195, 0, 16, 16)
-                    .CellTemplates(5).Bounds() = New Rectangle(211, 0, 16, 16)
-                    .CellTemplates(6).Bounds() = New Rectangle(16, 16, 111, 16)
-                    .CellTemplates(7).Bounds() = New Rectangle(137, 16, -1, 16)
-                    .CellTemplates(8).Bounds() = New Rectangle(211, 16, 16, 16)
+                    .CellTemplates(1).Bounds = New Rectangle(16, 0, 147, 16)
+                    .CellTemplates(2).Bounds = New Rectangle(163, 0, 16, 16)
+                    .CellTemplates(3).Bounds = New Rectangle(179, 0, 16, 16)
+                    .CellTemplates(4).Bounds = New Rectangle(195, 0, 16, 16)
+                    .CellTemplates(5).Bounds = New Rectangle(211, 0, 16, 16)
+                    .CellTemplates(6).Bounds = New Rectangle(16, 16, 111, 16)
+                    .CellTemplates(7).Bounds = New Rectangle(137, 16, -1, 16)
+                    .CellTemplates(8).Bounds = New Rectangle(211, 16, 16, 16)
                 End With
                 With ladvList.Templates(2)
-                    .CellTemplates(1).Bounds() = New Rectangle(32, 0, 163, 16)
-                    .CellTemplates(2).Bounds() = New Rectangle(195, 0, 16, 16)
-                    .CellTemplates(3).Bounds() = New Rectangle(211, 0, 16, 16)
+                    .CellTemplates(1).Bounds = New Rectangle(32, 0, 163, 16)
+                    .CellTemplates(2).Bounds = New Rectangle(195, 0, 16, 16)
+                    .CellTemplates(3).Bounds = New Rectangle(211, 0, 16, 16)
                 End With
                 With ladvList.Templates(3)
-                    .CellTemplates(1).Bounds() = New Rectangle(24, 0, 179, 24)
-                    .CellTemplates(2).Bounds() = New Rectangle(203, 0, 24, 24)
+                    .CellTemplates(1).Bounds = New Rectangle(24, 0, 179, 24)
+                    .CellTemplates(2).Bounds = New Rectangle(203, 0, 24, 24)
                 End With
                 With ladvList.Templates(4)
-                    .CellTemplates(1).Bounds() = New Rectangle(24, 0, 179, 24)
-                    .CellTemplates(2).Bounds() = New Rectangle(203, 0, 24, 24)
+                    .CellTemplates(1).Bounds = New Rectangle(24, 0, 179, 24)
+                    .CellTemplates(2).Bounds = New Rectangle(203, 0, 24, 24)
                 End With
                 With ladvChoice.Templates(0)
-                    .CellTemplates(1).Bounds() = New Rectangle(24, 0, 155, 24)
-                    .CellTemplates(2).Bounds() = New Rectangle(179, 0, 16, 24)
-                    .CellTemplates(3).Bounds() = New Rectangle(195, 0, 16, 24)
-                    .CellTemplates(4).Bounds() = New Rectangle(211, 0, 16, 24)
+                    .CellTemplates(1).Bounds = New Rectangle(24, 0, 155, 24)
+                    .CellTemplates(2).Bounds = New Rectangle(179, 0, 16, 24)
+                    .CellTemplates(3).Bounds = New Rectangle(195, 0, 16, 24)
+                    .CellTemplates(4).Bounds = New Rectangle(211, 0, 16, 24)
                 End With
 
-            ElseIf Convert.ToDouble(Me.Height) / Convert.ToDouble(Me.Width) >= 1 Then
+            ElseIf Me.Height / Me.Width >= 1 Then
                 'large
                 'Alle default-Size neu setzen
                 pnlChoiceMenu.Width = 240
@@ -293,41 +293,41 @@ Partial Public Class frm_Main
                 cmdAddList.Location = New Point(211, 37)
 
                 With ladvList.Templates(0)
-                    .CellTemplates(1).Bounds() = New Rectangle(16, 1, 147, 16)
-                    .CellTemplates(2).Bounds() = New Rectangle(163, 1, 16, 16)
-                    .CellTemplates(3).Bounds() = New Rectangle(179, 1, 16, 16)
-                    .CellTemplates(4).Bounds() = New Rectangle(195, 1, 16, 16)
-                    .CellTemplates(5).Bounds() = New Rectangle(211, 1, 16, 16)
+                    .CellTemplates(1).Bounds = New Rectangle(16, 1, 147, 16)
+                    .CellTemplates(2).Bounds = New Rectangle(163, 1, 16, 16)
+                    .CellTemplates(3).Bounds = New Rectangle(179, 1, 16, 16)
+                    .CellTemplates(4).Bounds = New Rectangle(195, 1, 16, 16)
+                    .CellTemplates(5).Bounds = New Rectangle(211, 1, 16, 16)
                 End With
 
                 With ladvList.Templates(1)
-                    .CellTemplates(1).Bounds() = New Rectangle(16, 0, 147, 16)
-                    .CellTemplates(2).Bounds() = New Rectangle(163, 0, 16, 16)
-                    .CellTemplates(3).Bounds() = New Rectangle(179, 0, 16, 16)
-                    .CellTemplates(4).Bounds() = New Rectangle(195, 0, 16, 16)
-                    .CellTemplates(5).Bounds() = New Rectangle(211, 0, 16, 16)
-                    .CellTemplates(6).Bounds() = New Rectangle(16, 16, 111, 16)
-                    .CellTemplates(7).Bounds() = New Rectangle(137, 16, -1, 16)
-                    .CellTemplates(8).Bounds() = New Rectangle(211, 16, 16, 16)
+                    .CellTemplates(1).Bounds = New Rectangle(16, 0, 147, 16)
+                    .CellTemplates(2).Bounds = New Rectangle(163, 0, 16, 16)
+                    .CellTemplates(3).Bounds = New Rectangle(179, 0, 16, 16)
+                    .CellTemplates(4).Bounds = New Rectangle(195, 0, 16, 16)
+                    .CellTemplates(5).Bounds = New Rectangle(211, 0, 16, 16)
+                    .CellTemplates(6).Bounds = New Rectangle(16, 16, 111, 16)
+                    .CellTemplates(7).Bounds = New Rectangle(137, 16, -1, 16)
+                    .CellTemplates(8).Bounds = New Rectangle(211, 16, 16, 16)
                 End With
                 With ladvList.Templates(2)
-                    .CellTemplates(1).Bounds() = New Rectangle(32, 0, 163, 16)
-                    .CellTemplates(2).Bounds() = New Rectangle(195, 0, 16, 16)
-                    .CellTemplates(3).Bounds() = New Rectangle(211, 0, 16, 16)
+                    .CellTemplates(1).Bounds = New Rectangle(32, 0, 163, 16)
+                    .CellTemplates(2).Bounds = New Rectangle(195, 0, 16, 16)
+                    .CellTemplates(3).Bounds = New Rectangle(211, 0, 16, 16)
                 End With
                 With ladvList.Templates(3)
-                    .CellTemplates(1).Bounds() = New Rectangle(24, 0, 179, 24)
-                    .CellTemplates(2).Bounds() = New Rectangle(203, 0, 24, 24)
+                    .CellTemplates(1).Bounds = New Rectangle(24, 0, 179, 24)
+                    .CellTemplates(2).Bounds = New Rectangle(203, 0, 24, 24)
                 End With
                 With ladvList.Templates(4)
-                    .CellTemplates(1).Bounds() = New Rectangle(24, 0, 179, 24)
-                    .CellTemplates(2).Bounds() = New Rectangle(203, 0, 24, 24)
+                    .CellTemplates(1).Bounds = New Rectangle(24, 0, 179, 24)
+                    .CellTemplates(2).Bounds = New Rectangle(203, 0, 24, 24)
                 End With
                 With ladvChoice.Templates(0)
-                    .CellTemplates(1).Bounds() = New Rectangle(24, 0, 155, 24)
-                    .CellTemplates(2).Bounds() = New Rectangle(179, 0, 16, 24)
-                    .CellTemplates(3).Bounds() = New Rectangle(195, 0, 16, 24)
-                    .CellTemplates(4).Bounds() = New Rectangle(211, 0, 16, 24)
+                    .CellTemplates(1).Bounds = New Rectangle(24, 0, 155, 24)
+                    .CellTemplates(2).Bounds = New Rectangle(179, 0, 16, 24)
+                    .CellTemplates(3).Bounds = New Rectangle(195, 0, 16, 24)
+                    .CellTemplates(4).Bounds = New Rectangle(211, 0, 16, 24)
                 End With
             Else
                 'LARGE
@@ -354,41 +354,41 @@ Partial Public Class frm_Main
                 ' example, the title goes 147 -> 227 and the last icon moves 211 -> 291, matching
                 ' cmdAddList at 291.
                 With ladvList.Templates(0)
-                    .CellTemplates(1).Bounds() = New Rectangle(16, 1, 227, 16)
-                    .CellTemplates(2).Bounds() = New Rectangle(243, 1, 16, 16)
-                    .CellTemplates(3).Bounds() = New Rectangle(259, 1, 16, 16)
-                    .CellTemplates(4).Bounds() = New Rectangle(275, 1, 16, 16)
-                    .CellTemplates(5).Bounds() = New Rectangle(291, 1, 16, 16)
+                    .CellTemplates(1).Bounds = New Rectangle(16, 1, 227, 16)
+                    .CellTemplates(2).Bounds = New Rectangle(243, 1, 16, 16)
+                    .CellTemplates(3).Bounds = New Rectangle(259, 1, 16, 16)
+                    .CellTemplates(4).Bounds = New Rectangle(275, 1, 16, 16)
+                    .CellTemplates(5).Bounds = New Rectangle(291, 1, 16, 16)
                 End With
 
                 With ladvList.Templates(1)
-                    .CellTemplates(1).Bounds() = New Rectangle(16, 0, 227, 16)
-                    .CellTemplates(2).Bounds() = New Rectangle(243, 0, 16, 16)
-                    .CellTemplates(3).Bounds() = New Rectangle(259, 0, 16, 16)
-                    .CellTemplates(4).Bounds() = New Rectangle(275, 0, 16, 16)
-                    .CellTemplates(5).Bounds() = New Rectangle(291, 0, 16, 16)
-                    .CellTemplates(6).Bounds() = New Rectangle(16, 16, 151, 16)
-                    .CellTemplates(7).Bounds() = New Rectangle(177, 16, -1, 16)
-                    .CellTemplates(8).Bounds() = New Rectangle(291, 16, 16, 16)
+                    .CellTemplates(1).Bounds = New Rectangle(16, 0, 227, 16)
+                    .CellTemplates(2).Bounds = New Rectangle(243, 0, 16, 16)
+                    .CellTemplates(3).Bounds = New Rectangle(259, 0, 16, 16)
+                    .CellTemplates(4).Bounds = New Rectangle(275, 0, 16, 16)
+                    .CellTemplates(5).Bounds = New Rectangle(291, 0, 16, 16)
+                    .CellTemplates(6).Bounds = New Rectangle(16, 16, 151, 16)
+                    .CellTemplates(7).Bounds = New Rectangle(177, 16, -1, 16)
+                    .CellTemplates(8).Bounds = New Rectangle(291, 16, 16, 16)
                 End With
                 With ladvList.Templates(2)
-                    .CellTemplates(1).Bounds() = New Rectangle(32, 0, 243, 16)
-                    .CellTemplates(2).Bounds() = New Rectangle(275, 0, 16, 16)
-                    .CellTemplates(3).Bounds() = New Rectangle(291, 0, 16, 16)
+                    .CellTemplates(1).Bounds = New Rectangle(32, 0, 243, 16)
+                    .CellTemplates(2).Bounds = New Rectangle(275, 0, 16, 16)
+                    .CellTemplates(3).Bounds = New Rectangle(291, 0, 16, 16)
                 End With
                 With ladvList.Templates(3)
-                    .CellTemplates(1).Bounds() = New Rectangle(24, 0, 259, 24)
-                    .CellTemplates(2).Bounds() = New Rectangle(283, 0, 24, 24)
+                    .CellTemplates(1).Bounds = New Rectangle(24, 0, 259, 24)
+                    .CellTemplates(2).Bounds = New Rectangle(283, 0, 24, 24)
                 End With
                 With ladvList.Templates(4)
-                    .CellTemplates(1).Bounds() = New Rectangle(24, 0, 259, 24)
-                    .CellTemplates(2).Bounds() = New Rectangle(283, 0, 24, 24)
+                    .CellTemplates(1).Bounds = New Rectangle(24, 0, 259, 24)
+                    .CellTemplates(2).Bounds = New Rectangle(283, 0, 24, 24)
                 End With
                 With ladvChoice.Templates(0)
-                    .CellTemplates(1).Bounds() = New Rectangle(24, 0, 235, 24)
-                    .CellTemplates(2).Bounds() = New Rectangle(259, 0, 16, 24)
-                    .CellTemplates(3).Bounds() = New Rectangle(275, 0, 16, 24)
-                    .CellTemplates(4).Bounds() = New Rectangle(291, 0, 16, 24)
+                    .CellTemplates(1).Bounds = New Rectangle(24, 0, 235, 24)
+                    .CellTemplates(2).Bounds = New Rectangle(259, 0, 16, 24)
+                    .CellTemplates(3).Bounds = New Rectangle(275, 0, 16, 24)
+                    .CellTemplates(4).Bounds = New Rectangle(291, 0, 16, 24)
                 End With
             End If
         Catch ex As Exception

@@ -33,7 +33,6 @@ Partial Public Class frm_Main
         ' The logo is sized to the form's size at construction time, so it covers the whole form
         ' as the splash background.
         pbxLogo.Size = New System.Drawing.Size(Me.Width, Me.Height)
-        pbxLogo.SizeMode = 3
         Label1.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Bold)
         ' Centers the 216-pixel label horizontally, 80 pixels above the bottom edge; e.g. a
         ' 240-wide form gives x = (240 - 216) / 2 = 12.
