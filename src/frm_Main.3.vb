@@ -300,7 +300,7 @@ Partial Public Class frm_Main
     End Sub
 
     Private Sub SetTemplates()
-        Dim strStyle As Drawing.Font
+        Dim fntBase As Drawing.Font
 
         If wkOldFontSize = wkFontSize Then
             'Nothing
@@ -308,30 +308,30 @@ Partial Public Class frm_Main
             ' Sizes are shifted by the difference between the old and new setting, and the base
             ' font is read before its cell is replaced. For example, size 10 with old 2 and new 1
             ' gives 10 - 2 + 1 = 9.
-            strStyle = CType(ladvList.Templates(2).CellTemplates(1), Resco.Controls.TextCell).TextFont
-            CType(ladvList.Templates(2).CellTemplates(1), Resco.Controls.TextCell).TextFont = New Drawing.Font(strStyle.Name, strStyle.Size - wkOldFontSize + wkFontSize, strStyle.Style)
+            fntBase = CType(ladvList.Templates(2).CellTemplates(1), Resco.Controls.TextCell).TextFont
+            CType(ladvList.Templates(2).CellTemplates(1), Resco.Controls.TextCell).TextFont = New Drawing.Font(fntBase.Name, fntBase.Size - wkOldFontSize + wkFontSize, fntBase.Style)
             ' This cell takes the size of cell 1 of the same template, not its own previous size.
-            CType(ladvList.Templates(2).CellTemplates(8), Resco.Controls.TextCell).TextFont = New Drawing.Font(strStyle.Name, strStyle.Size - wkOldFontSize + wkFontSize, strStyle.Style)
+            CType(ladvList.Templates(2).CellTemplates(8), Resco.Controls.TextCell).TextFont = New Drawing.Font(fntBase.Name, fntBase.Size - wkOldFontSize + wkFontSize, fntBase.Style)
 
-            strStyle = CType(ladvList.Templates(1).CellTemplates(1), Resco.Controls.TextCell).TextFont
-            CType(ladvList.Templates(1).CellTemplates(1), Resco.Controls.TextCell).TextFont = New Drawing.Font(strStyle.Name, strStyle.Size - wkOldFontSize + wkFontSize, strStyle.Style)
-            CType(ladvList.Templates(1).CellTemplates(6), Resco.Controls.TextCell).TextFont = New Drawing.Font(strStyle.Name, strStyle.Size - wkOldFontSize + wkFontSize, strStyle.Style)
-            CType(ladvList.Templates(1).CellTemplates(7), Resco.Controls.TextCell).TextFont = New Drawing.Font(strStyle.Name, strStyle.Size - wkOldFontSize + wkFontSize, strStyle.Style)
+            fntBase = CType(ladvList.Templates(1).CellTemplates(1), Resco.Controls.TextCell).TextFont
+            CType(ladvList.Templates(1).CellTemplates(1), Resco.Controls.TextCell).TextFont = New Drawing.Font(fntBase.Name, fntBase.Size - wkOldFontSize + wkFontSize, fntBase.Style)
+            CType(ladvList.Templates(1).CellTemplates(6), Resco.Controls.TextCell).TextFont = New Drawing.Font(fntBase.Name, fntBase.Size - wkOldFontSize + wkFontSize, fntBase.Style)
+            CType(ladvList.Templates(1).CellTemplates(7), Resco.Controls.TextCell).TextFont = New Drawing.Font(fntBase.Name, fntBase.Size - wkOldFontSize + wkFontSize, fntBase.Style)
 
-            strStyle = CType(ladvList.Templates(0).CellTemplates(1), Resco.Controls.TextCell).TextFont
-            CType(ladvList.Templates(0).CellTemplates(1), Resco.Controls.TextCell).TextFont = New Drawing.Font(strStyle.Name, strStyle.Size - wkOldFontSize + wkFontSize, strStyle.Style)
+            fntBase = CType(ladvList.Templates(0).CellTemplates(1), Resco.Controls.TextCell).TextFont
+            CType(ladvList.Templates(0).CellTemplates(1), Resco.Controls.TextCell).TextFont = New Drawing.Font(fntBase.Name, fntBase.Size - wkOldFontSize + wkFontSize, fntBase.Style)
 
-            strStyle = CType(ladvList.Templates(3).CellTemplates(1), Resco.Controls.TextCell).TextFont
-            CType(ladvList.Templates(3).CellTemplates(1), Resco.Controls.TextCell).TextFont = New Drawing.Font(strStyle.Name, strStyle.Size - wkOldFontSize + wkFontSize, strStyle.Style)
+            fntBase = CType(ladvList.Templates(3).CellTemplates(1), Resco.Controls.TextCell).TextFont
+            CType(ladvList.Templates(3).CellTemplates(1), Resco.Controls.TextCell).TextFont = New Drawing.Font(fntBase.Name, fntBase.Size - wkOldFontSize + wkFontSize, fntBase.Style)
 
-            strStyle = CType(ladvList.Templates(4).CellTemplates(1), Resco.Controls.TextCell).TextFont
-            CType(ladvList.Templates(4).CellTemplates(1), Resco.Controls.TextCell).TextFont = New Drawing.Font(strStyle.Name, strStyle.Size - wkOldFontSize + wkFontSize, strStyle.Style)
-            strStyle = CType(ladvList.Templates(4).CellTemplates(3), Resco.Controls.TextCell).TextFont
-            CType(ladvList.Templates(4).CellTemplates(3), Resco.Controls.TextCell).TextFont = New Drawing.Font(strStyle.Name, strStyle.Size - wkOldFontSize + wkFontSize, strStyle.Style)
+            fntBase = CType(ladvList.Templates(4).CellTemplates(1), Resco.Controls.TextCell).TextFont
+            CType(ladvList.Templates(4).CellTemplates(1), Resco.Controls.TextCell).TextFont = New Drawing.Font(fntBase.Name, fntBase.Size - wkOldFontSize + wkFontSize, fntBase.Style)
+            fntBase = CType(ladvList.Templates(4).CellTemplates(3), Resco.Controls.TextCell).TextFont
+            CType(ladvList.Templates(4).CellTemplates(3), Resco.Controls.TextCell).TextFont = New Drawing.Font(fntBase.Name, fntBase.Size - wkOldFontSize + wkFontSize, fntBase.Style)
             ' Cells 4, 5 and 8 take the font of cell 3 read just above.
-            CType(ladvList.Templates(4).CellTemplates(4), Resco.Controls.TextCell).TextFont = New Drawing.Font(strStyle.Name, strStyle.Size - wkOldFontSize + wkFontSize, strStyle.Style)
-            CType(ladvList.Templates(4).CellTemplates(5), Resco.Controls.TextCell).TextFont = New Drawing.Font(strStyle.Name, strStyle.Size - wkOldFontSize + wkFontSize, strStyle.Style)
-            CType(ladvList.Templates(4).CellTemplates(8), Resco.Controls.TextCell).TextFont = New Drawing.Font(strStyle.Name, strStyle.Size - wkOldFontSize + wkFontSize, strStyle.Style)
+            CType(ladvList.Templates(4).CellTemplates(4), Resco.Controls.TextCell).TextFont = New Drawing.Font(fntBase.Name, fntBase.Size - wkOldFontSize + wkFontSize, fntBase.Style)
+            CType(ladvList.Templates(4).CellTemplates(5), Resco.Controls.TextCell).TextFont = New Drawing.Font(fntBase.Name, fntBase.Size - wkOldFontSize + wkFontSize, fntBase.Style)
+            CType(ladvList.Templates(4).CellTemplates(8), Resco.Controls.TextCell).TextFont = New Drawing.Font(fntBase.Name, fntBase.Size - wkOldFontSize + wkFontSize, fntBase.Style)
 
             ' Storing the applied size makes the next call skip the block until the setting
             ' changes again, so the shift is never applied twice.

@@ -250,11 +250,11 @@ Partial Public Class frm_Main
                 End If
             Case ColumnCat.ListImg
                 'Only EDIT
-                Dim blub As New frm_Enter(frm_Enter.SectType.Category, True, CStr(e.DataRow(ColumnCat.Category)), "")
-                If blub.ShowDialog = DialogResult.OK Then
+                Dim frmEnter As New frm_Enter(frm_Enter.SectType.Category, True, CStr(e.DataRow(ColumnCat.Category)), "")
+                If frmEnter.ShowDialog = DialogResult.OK Then
                     LoadChoiceData()
                 End If
-                blub.Dispose()
+                frmEnter.Dispose()
             Case ColumnCat.DeleteImg
                 ' The default category cannot be deleted. The No branch below relies on it staying
                 ' as the target for moved lists.
@@ -376,8 +376,7 @@ Partial Public Class frm_Main
                             If wkCurrCat = e.DataRow(ColumnCat.Category) Then
                                 wkSQLText = "SELECT fldCatName FROM tblCategory WHERE fldDefault = 1"
                                 wkSQLCmd = New SqlCeCommand(wkSQLText, intConDatabase)
-                                Dim wkNewCatName As String = wkSQLCmd.ExecuteScalar.ToString
-                                wkCurrCat = wkNewCatName
+                                wkCurrCat = wkSQLCmd.ExecuteScalar.ToString
                                 wkSQLText = "UPDATE tblConfigs SET fldLastCatID = '" & _
                                     wkCurrCat.Replace("'", "''") & "' WHERE fldID = 0"
                                 wkSQLCmd = New SqlCeCommand(wkSQLText, intConDatabase)
@@ -419,11 +418,11 @@ Partial Public Class frm_Main
             Case Sections.Categories
                 'Insert New Category
                 Cursor.Current = Cursors.WaitCursor
-                Dim blub As New frm_Enter(frm_Enter.SectType.Category, False, "", "")
-                If blub.ShowDialog = DialogResult.OK Then
+                Dim frmEnter As New frm_Enter(frm_Enter.SectType.Category, False, "", "")
+                If frmEnter.ShowDialog = DialogResult.OK Then
                     LoadChoiceData()
                 End If
-                blub.Dispose()
+                frmEnter.Dispose()
 
             Case Sections.ToDos
                 'Insert New Item
@@ -440,11 +439,11 @@ Partial Public Class frm_Main
                     End If
                 End If
                 Cursor.Current = Cursors.WaitCursor
-                Dim blub As New frm_Enter(frm_Enter.SectType.Item, False, "", wkCurrListName)
-                If blub.ShowDialog = DialogResult.OK Then
+                Dim frmEnter As New frm_Enter(frm_Enter.SectType.Item, False, "", wkCurrListName)
+                If frmEnter.ShowDialog = DialogResult.OK Then
                     LoadChoiceData()
                 End If
-                blub.Dispose()
+                frmEnter.Dispose()
 
         End Select
     End Sub

@@ -59,8 +59,8 @@ Partial Public Class frm_Main
 
                     Cursor.Current = Cursors.WaitCursor
                     Dim wkEnter As New frm_Enter(frm_Enter.SectType.Item, False, "", wkCurrListName)
-                    ' 1 is DialogResult.OK. Cancelling the dialog leaves the list as it was.
-                    If wkEnter.ShowDialog = 1 Then
+                    ' Cancelling the dialog leaves the list as it was.
+                    If wkEnter.ShowDialog = DialogResult.OK Then
                         LoadChoiceData()
                     End If
                     wkEnter.Dispose()
@@ -73,7 +73,7 @@ Partial Public Class frm_Main
                     Cursor.Current = Cursors.WaitCursor
                     wkCurrListName = e.DataRow(ColumnList.ListName)
                     Dim wkEnter As New frm_Enter(frm_Enter.SectType.List, True, , wkCurrListName)
-                    If wkEnter.ShowDialog = 1 Then
+                    If wkEnter.ShowDialog = DialogResult.OK Then
                         LoadChoiceData()
                     End If
                     wkEnter.Dispose()
@@ -148,7 +148,7 @@ Partial Public Class frm_Main
                     While sqlRead.Read
                         ' Cells 0 to 8 are filled below. The Case 2 branch reads this layout back:
                         ' 0 done flag, 1 item text, 4 list name, 5 task OID, 8 date text.
-                        Dim wkRowData As New Resco.Controls.Row(3 - 1, 2, 9)
+                        Dim wkRowData As New Resco.Controls.Row(2, 2, 9)
                         wkRowData(0) = sqlRead("fldBilled")
                         wkRowData(1) = sqlRead("fldItem")
                         wkRowData(2) = 7
@@ -256,7 +256,7 @@ Partial Public Class frm_Main
 
                     Cursor.Current = Cursors.WaitCursor
                     Dim wkEnter As New frm_Enter(frm_Enter.SectType.Item, False, , wkCurrListName)
-                    If wkEnter.ShowDialog = 1 Then
+                    If wkEnter.ShowDialog = DialogResult.OK Then
                         LoadChoiceData()
                         ' Reselecting restores the expanded state that the rebuild removed. The
                         ' items are then read again so the new one appears.
@@ -267,7 +267,7 @@ Partial Public Class frm_Main
                         Dim sqlCom As New SqlCeCommand(sqlStr, intConDatabase)
                         Dim sqlRead As SqlCeDataReader = sqlCom.ExecuteReader
                         While sqlRead.Read
-                            Dim wkRowData As New Resco.Controls.Row(3 - 1, 2, 9)
+                            Dim wkRowData As New Resco.Controls.Row(2, 2, 9)
                             wkRowData(0) = sqlRead("fldBilled")
                             wkRowData(1) = sqlRead("fldItem")
                             wkRowData(2) = 7
@@ -340,7 +340,7 @@ Partial Public Class frm_Main
                     Cursor.Current = Cursors.WaitCursor
                     wkCurrListName = e.DataRow(ColumnList.ListName)
                     Dim wkEnter As New frm_Enter(frm_Enter.SectType.List, True, , wkCurrListName)
-                    If wkEnter.ShowDialog = 1 Then
+                    If wkEnter.ShowDialog = DialogResult.OK Then
                         LoadChoiceData()
                         ' Any exception while reselecting or refilling the items is discarded. The
                         ' rename done in the dialog stays in effect and the list simply shows
@@ -357,7 +357,7 @@ Partial Public Class frm_Main
                             Dim sqlCom As New SqlCeCommand(sqlStr, intConDatabase)
                             Dim sqlRead As SqlCeDataReader = sqlCom.ExecuteReader
                             While sqlRead.Read
-                                Dim wkRowData As New Resco.Controls.Row(3 - 1, 2, 9)
+                                Dim wkRowData As New Resco.Controls.Row(2, 2, 9)
                                 wkRowData(0) = sqlRead("fldBilled")
                                 wkRowData(1) = sqlRead("fldItem")
                                 wkRowData(2) = 7
@@ -460,7 +460,7 @@ Partial Public Class frm_Main
                     wkCurrListName = e.DataRow(ColumnList.ListName)
                     Cursor.Current = Cursors.WaitCursor
                     Dim wkTask As New frm_Task
-                    If wkTask.ShowDialog = 1 Then
+                    If wkTask.ShowDialog = DialogResult.OK Then
                         LoadChoiceData()
                         ladvList.DataRows(wkRowIndex).Selected = True
                         Dim sqlStr As String = "SELECT * FROM tblListContent WHERE fldListName = '" & wkCurrListName.Replace("'", "''") & "'"
@@ -468,7 +468,7 @@ Partial Public Class frm_Main
                         Dim sqlCom As New SqlCeCommand(sqlStr, intConDatabase)
                         Dim sqlRead As SqlCeDataReader = sqlCom.ExecuteReader
                         While sqlRead.Read
-                            Dim wkRowData As New Resco.Controls.Row(3 - 1, 2, 9)
+                            Dim wkRowData As New Resco.Controls.Row(2, 2, 9)
                             wkRowData(0) = sqlRead("fldBilled")
                             wkRowData(1) = sqlRead("fldItem")
                             wkRowData(2) = 7
@@ -586,34 +586,34 @@ Partial Public Class frm_Main
                         ' The command object is reused for the read. It is disposed only after the
                         ' reader is closed.
                         cmdSql.CommandText = wkSqlStr
-                        Dim reas As SqlCeDataReader = cmdSql.ExecuteReader
-                        While reas.Read
+                        Dim sqlRead As SqlCeDataReader = cmdSql.ExecuteReader
+                        While sqlRead.Read
                             e.DataRow(8) = int_pW_LanguageText.getMessage("lbl_StartDate") & " "
-                            If TypeOf (reas("fldInsert")) Is DBNull Then
+                            If TypeOf (sqlRead("fldInsert")) Is DBNull Then
                                 e.DataRow(8) &= int_pW_LanguageText.getMessage("lbl_NoneDate")
                             Else
-                                Select Case reas("fldInsert").ToString
+                                Select Case sqlRead("fldInsert").ToString
                                     Case Data.SqlTypes.SqlDateTime.MinValue.ToString
                                         e.DataRow(8) &= int_pW_LanguageText.getMessage("lbl_NoneDate")
                                     Case Else
-                                        e.DataRow(8) &= Format(reas("fldInsert"), intDateFormatShort)
+                                        e.DataRow(8) &= Format(sqlRead("fldInsert"), intDateFormatShort)
                                 End Select
                             End If
                             e.DataRow(8) &= vbNewLine
                             e.DataRow(8) &= int_pW_LanguageText.getMessage("lbl_DueDate") & " "
-                            If TypeOf (reas("fldEnds")) Is DBNull Then
+                            If TypeOf (sqlRead("fldEnds")) Is DBNull Then
                                 e.DataRow(8) &= int_pW_LanguageText.getMessage("lbl_NoneDate")
                             Else
-                                Select Case reas("fldEnds").ToString
+                                Select Case sqlRead("fldEnds").ToString
                                     Case Data.SqlTypes.SqlDateTime.MinValue.ToString
                                         e.DataRow(8) &= int_pW_LanguageText.getMessage("lbl_NoneDate")
                                     Case Else
-                                        e.DataRow(8) &= Format(reas("fldEnds"), intDateFormatShort)
+                                        e.DataRow(8) &= Format(sqlRead("fldEnds"), intDateFormatShort)
                                 End Select
                             End If
                         End While
-                        reas.Close()
-                        reas.Dispose()
+                        sqlRead.Close()
+                        sqlRead.Dispose()
                         cmdSql.Dispose()
                         e.DataRow(0) = 0
                         If Not e.DataRow(5) = 0 Then clsTask.UpdateCheckState(e.DataRow(5).ToString, False)
@@ -635,7 +635,7 @@ Partial Public Class frm_Main
                     wkCurrListName = e.DataRow(4).ToString
                     Cursor.Current = Cursors.WaitCursor
                     Dim wkEnter As New frm_Enter(frm_Enter.SectType.Item, True, e.DataRow(1), wkCurrListName)
-                    If wkEnter.ShowDialog = 1 Then
+                    If wkEnter.ShowDialog = DialogResult.OK Then
                         LoadChoiceData()
 
                         Dim wkRowCounter As Integer
@@ -653,7 +653,7 @@ Partial Public Class frm_Main
                         Dim sqlCom As New SqlCeCommand(sqlStr, intConDatabase)
                         Dim sqlRead As SqlCeDataReader = sqlCom.ExecuteReader
                         While sqlRead.Read
-                            Dim wkRowData As New Resco.Controls.Row(3 - 1, 2, 9)
+                            Dim wkRowData As New Resco.Controls.Row(2, 2, 9)
                             wkRowData(0) = sqlRead("fldBilled")
                             wkRowData(1) = sqlRead("fldItem")
                             wkRowData(2) = 7
