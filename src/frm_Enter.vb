@@ -336,10 +336,8 @@ Public Class frm_Enter
             rsData = rs.ExecuteReader
             Me.detViewInsEditDetails.Items(2).Label = int_pW_LanguageText.getMessage("lbl_Header_Cat").TrimEnd(" "c)
             CType(Me.detViewInsEditDetails.Items(2), ItemComboBox).Clear()
-            Dim wkDView As DetailView
             Do While rsData.Read()
-                wkDView = Me.detViewInsEditDetails
-                CType(wkDView.Items(2), ItemComboBox).Add(rsData.Item("fldCatName"))
+                CType(Me.detViewInsEditDetails.Items(2), ItemComboBox).Add(rsData.Item("fldCatName"))
             Loop
             rsData.Close()
             rsData.Dispose()
@@ -622,7 +620,7 @@ Public Class frm_Enter
                     rs = New SqlCeCommand(sqlString, intConDatabase)
                     rs.Transaction = trans
                     rs.Parameters.AddWithValue("@NewName", Me.detViewInsEdit.Items(0).Value.ToString)
-                    rs.Parameters.AddWithValue("@NewCat", Me.detViewInsEditDetails.Items(2).Text.ToString)
+                    rs.Parameters.AddWithValue("@NewCat", Me.detViewInsEditDetails.Items(2).Text)
                     rs.Parameters.AddWithValue("@OldName", Me.detViewInsEdit.Items(0).Tag.ToString)
                     rs.Parameters.AddWithValue("@Cat", wkCurrCat)
                     rs.ExecuteNonQuery()
@@ -710,7 +708,7 @@ Public Class frm_Enter
                     Else
                         rs.Parameters.AddWithValue("@Finish", CDate(Me.detViewInsEditDetails.Items(3).Value))
                     End If
-                    rs.Parameters.AddWithValue("@Note", Me.detViewInsEditDetails.Items("fldNote").Text.ToString)
+                    rs.Parameters.AddWithValue("@Note", Me.detViewInsEditDetails.Items("fldNote").Text)
                     rs.Parameters.AddWithValue("@ListName", wkCurrListName)
                     rs.Parameters.AddWithValue("@OldItem", Me.detViewInsEdit.Items(0).Tag.ToString)
                     rs.Parameters.AddWithValue("@Cat", wkCurrCat)
@@ -740,7 +738,7 @@ Public Class frm_Enter
                             wkOLItem.Complete = True
                         End If
                         wkOLItem.Importance = CType(Me.cmdPriorNorm.Tag, Importance)
-                        wkOLItem.Body = Me.detViewInsEditDetails.Items("fldNote").Text.ToString
+                        wkOLItem.Body = Me.detViewInsEditDetails.Items("fldNote").Text
                         'Save changes to the item
                         TaskEventEnabled = False
                         wkOLItem.Update()
@@ -773,7 +771,7 @@ Public Class frm_Enter
         If TypeOf e.item Is Resco.Controls.ItemTextBox Then
             ' When the first character of a text item is typed, it is raised to upper case, so
             ' names start with a capital.
-            If CType(CType(e.item, ItemTextBox).Text, String).Length = 1 Then
+            If CType(e.item, ItemTextBox).Text.Length = 1 Then
                 e.item.Value = e.item.Value.ToString.ToUpper
             End If
         End If
@@ -1174,13 +1172,13 @@ Public Class frm_Enter
                             wkTask.DueDate = CDate(Format(Me.detViewInsEditDetails.Items(1).Value, intDateFormatShort))
                         End If
                         wkTask.Importance = CType(Me.cmdPriorNorm.Tag, Importance)
-                        wkTask.Body = Me.detViewInsEditDetails.Items("fldNote").Text.ToString
+                        wkTask.Body = Me.detViewInsEditDetails.Items("fldNote").Text
                         wkTask.Update()
                         ' Complete is set only after the task has been stored by the first Update,
                         ' and a second Update writes it.
                         wkTask.Complete = CType(Me.detViewInsEditDetails.Items(2), ItemComboBox).SelectedIndex <> 0
                         wkTask.Update()
-                        TaskOID = CType(CType(wkTask, PimItem).ItemId.Value, Integer)
+                        TaskOID = wkTask.ItemId.Value
                     Catch exp As SystemException
                         MessageBox.Show(exp.Message)
                     End Try
@@ -1215,7 +1213,7 @@ Public Class frm_Enter
                 End If
                 rs.Parameters.AddWithValue("@OID", TaskOID)
                 rs.Parameters.AddWithValue("@Cat", wkCurrCat)
-                rs.Parameters.AddWithValue("@Note", Me.detViewInsEditDetails.Items("fldNote").Text.ToString)
+                rs.Parameters.AddWithValue("@Note", Me.detViewInsEditDetails.Items("fldNote").Text)
                 rs.ExecuteNonQuery()
                 rs.Dispose()
 

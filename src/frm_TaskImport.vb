@@ -52,7 +52,7 @@ Public Class frm_TaskImport
         Me.dtvItems.Items.Clear()
         Try
             Dim adp As SqlCeDataAdapter
-            Dim tsk As New InTheHand.WindowsMobile.PocketOutlook.Task
+            Dim tsk As InTheHand.WindowsMobile.PocketOutlook.Task
             Dim fld As InTheHand.WindowsMobile.PocketOutlook.TaskFolder = modMain.clsTask.po.Tasks
             ' With no tasks on the device there is nothing to offer, so the import button is
             ' disabled and the lists are not read.
@@ -103,7 +103,7 @@ Public Class frm_TaskImport
                 ' Tasks whose ItemId already appears as fldOID in any list row are left out, so a
                 ' task can be imported only once across all lists. The OID table is read once,
                 ' before the loop, for all tasks.
-                Dim rws As DataRow() = ds.Tables("tblOIDs").Select("fldOID = " & CType("'" & tsk.ItemId.ToString & "'", String))
+                Dim rws As DataRow() = ds.Tables("tblOIDs").Select("fldOID = '" & tsk.ItemId.ToString & "'")
                 If rws.Length < 1 Then
                     With Me.dtvItems
                         Dim DVItemcb As New Resco.Controls.ItemCheckBox
