@@ -69,8 +69,8 @@ Public Class frm_Help
                 Me.tbarMain.Buttons(2).Pushed = True
                 ' All texts come from the "CIHelp" section of the language table. lbl_Header
                 ' replaces the header text set by the designer.
-                Dim LibSQL As New int_pW_LanguageText("CIHelp")
-                Me.lblHeader_Help.Text = LibSQL.getMessage("lbl_Header")
+                Dim HelpText As New int_pW_LanguageText("CIHelp")
+                Me.lblHeader_Help.Text = HelpText.getMessage("lbl_Header")
                 ' The order of these keys is the order of the rows on screen.
                 Dim langTypArr() As String = {"Help_FScmdCancel", "Help_FScmdSave", "Help_cmdHelp", _
                                               "Help_cmdPriorHigh", "Help_cmdPriorNorm", _
@@ -86,7 +86,7 @@ Public Class frm_Help
                         ' Each entry must hold at least one "|", or langArr(1) throws
                         ' IndexOutOfRangeException. The part before it goes to the image cell and
                         ' the part after to the text cell. Anything after a second "|" is dropped.
-                        langArr = LibSQL.getMessage(langTyp).Split("|")
+                        langArr = HelpText.getMessage(langTyp).Split("|")
                         langRow.Item(0) = langArr(0)
                         langRow.Item(1) = langArr(1)
                         .DataRows.Add(langRow)
@@ -97,8 +97,8 @@ Public Class frm_Help
                 Me.tbarMain.Buttons(0).Enabled = False
                 Me.tbarMain.Buttons(1).Enabled = False
                 Me.tbarMain.Buttons(2).Pushed = True
-                Dim LibSQL As New int_pW_LanguageText("CIHelp")
-                Me.lblHeader_Help.Text = LibSQL.getMessage("lbl_Header")
+                Dim HelpText As New int_pW_LanguageText("CIHelp")
+                Me.lblHeader_Help.Text = HelpText.getMessage("lbl_Header")
                 Dim langTypArr() As String = {"Help_EnterCategory", "Help_cmdPriorHigh", "Help_cmdPriorNorm", _
                                               "Help_cmdPriorLow", "Help_cmdSave", "Help_cmdCancel", _
                                               "Help_cmdHelp"}
@@ -108,7 +108,7 @@ Public Class frm_Help
                 For Each langTyp As String In langTypArr
                     With Me.ladvHelp
                         langRow = New Resco.Controls.Row(0, 0, 2)
-                        langArr = LibSQL.getMessage(langTyp).Split("|")
+                        langArr = HelpText.getMessage(langTyp).Split("|")
                         langRow.Item(0) = langArr(0)
                         langRow.Item(1) = langArr(1)
                         .DataRows.Add(langRow)
@@ -119,8 +119,8 @@ Public Class frm_Help
                 Me.tbarMain.Buttons(0).Enabled = False
                 Me.tbarMain.Buttons(1).Enabled = False
                 Me.tbarMain.Buttons(2).Pushed = True
-                Dim LibSQL As New int_pW_LanguageText("CIHelp")
-                Me.lblHeader_Help.Text = LibSQL.getMessage("lbl_Header")
+                Dim HelpText As New int_pW_LanguageText("CIHelp")
+                Me.lblHeader_Help.Text = HelpText.getMessage("lbl_Header")
                 Dim langTypArr() As String = {"Help_EnterList", "Help_cmdPriorHigh", "Help_cmdPriorNorm", _
                                             "Help_cmdPriorLow", "Help_cmdExpand", "Help_cmdSave", _
                                             "Help_cmdCancel", "Help_cmdHelp"}
@@ -130,7 +130,7 @@ Public Class frm_Help
                 For Each langTyp As String In langTypArr
                     With Me.ladvHelp
                         langRow = New Resco.Controls.Row(0, 0, 2)
-                        langArr = LibSQL.getMessage(langTyp).Split("|")
+                        langArr = HelpText.getMessage(langTyp).Split("|")
                         langRow.Item(0) = langArr(0)
                         langRow.Item(1) = langArr(1)
                         .DataRows.Add(langRow)
@@ -141,8 +141,8 @@ Public Class frm_Help
                 Me.tbarMain.Buttons(0).Enabled = False
                 Me.tbarMain.Buttons(1).Enabled = False
                 Me.tbarMain.Buttons(2).Pushed = True
-                Dim LibSQL As New int_pW_LanguageText("CIHelp")
-                Me.lblHeader_Help.Text = LibSQL.getMessage("lbl_Header")
+                Dim HelpText As New int_pW_LanguageText("CIHelp")
+                Me.lblHeader_Help.Text = HelpText.getMessage("lbl_Header")
                 Dim langTypArr() As String = {"Help_EnterToDo", "Help_cmdPriorHigh", "Help_cmdPriorNorm", _
                                             "Help_cmdPriorLow", "Help_cmdExpand", "Help_cmdSave", _
                                             "Help_cmdCancel", "Help_cmdHelp"}
@@ -152,7 +152,7 @@ Public Class frm_Help
                 For Each langTyp As String In langTypArr
                     With Me.ladvHelp
                         langRow = New Resco.Controls.Row(0, 0, 2)
-                        langArr = LibSQL.getMessage(langTyp).Split("|")
+                        langArr = HelpText.getMessage(langTyp).Split("|")
                         langRow.Item(0) = langArr(0)
                         langRow.Item(1) = langArr(1)
                         .DataRows.Add(langRow)
@@ -163,8 +163,8 @@ Public Class frm_Help
                 Me.tbarMain.Buttons(0).Enabled = False
                 Me.tbarMain.Buttons(1).Enabled = False
                 Me.tbarMain.Buttons(2).Pushed = True
-                Dim LibSQL As New int_pW_LanguageText("CIHelp")
-                Me.lblHeader_Help.Text = LibSQL.getMessage("lbl_Header")
+                Dim HelpText As New int_pW_LanguageText("CIHelp")
+                Me.lblHeader_Help.Text = HelpText.getMessage("lbl_Header")
                 Dim langTypArr() As String = {"Help_MainCategory", "Help_cmdChoice", "Help_cmdDefault", _
                                             "Help_cmdEdit", "Help_cmdDelete", "Help_cmdBack", _
                                             "Help_cmdAdd", "Help_cmdHelp"}
@@ -174,7 +174,7 @@ Public Class frm_Help
                 For Each langTyp As String In langTypArr
                     With Me.ladvHelp
                         langRow = New Resco.Controls.Row(0, 0, 2)
-                        langArr = LibSQL.getMessage(langTyp).Split("|")
+                        langArr = HelpText.getMessage(langTyp).Split("|")
                         langRow.Item(0) = langArr(0)
                         langRow.Item(1) = langArr(1)
                         .DataRows.Add(langRow)
@@ -199,8 +199,8 @@ Public Class frm_Help
                 Me.MainMenu1.MenuItems.Add(uncheckedMenu)
                 Me.MainMenu1.MenuItems.Item(0).Enabled = False
                 Me.MainMenu1.MenuItems.Item(1).Enabled = False
-                Dim LibSQL As New int_pW_LanguageText("CIHelp")
-                Me.lblHeader_Help.Text = LibSQL.getMessage("lbl_Header")
+                Dim HelpText As New int_pW_LanguageText("CIHelp")
+                Me.lblHeader_Help.Text = HelpText.getMessage("lbl_Header")
                 Dim langTypArr() As String = {"Help_MainList", "Help_cmdTaskSync", "Help_Category", _
                                               "Help_cmdAdd", "Help_cmdExpand", "Help_cmdView", _
                                               "Help_cmdEdit", "Help_cmdDelete", "Help_cmdTask", "Help_cmdHelp"}
@@ -210,7 +210,7 @@ Public Class frm_Help
                 For Each langTyp As String In langTypArr
                     With Me.ladvHelp
                         langRow = New Resco.Controls.Row(0, 0, 2)
-                        langArr = LibSQL.getMessage(langTyp).Split("|")
+                        langArr = HelpText.getMessage(langTyp).Split("|")
                         langRow.Item(0) = langArr(0)
                         langRow.Item(1) = langArr(1)
                         .DataRows.Add(langRow)
@@ -227,8 +227,8 @@ Public Class frm_Help
                 Me.tbarMain.Buttons(0).Enabled = False
                 Me.tbarMain.Buttons(1).Enabled = False
                 Me.tbarMain.Buttons(2).Pushed = True
-                Dim LibSQL As New int_pW_LanguageText("CIHelp")
-                Me.lblHeader_Help.Text = LibSQL.getMessage("lbl_Header")
+                Dim HelpText As New int_pW_LanguageText("CIHelp")
+                Me.lblHeader_Help.Text = HelpText.getMessage("lbl_Header")
                 Dim langTypArr() As String = {"Help_MainToDo", "Help_cmdZoom", "Help_cmdBack", "Help_cmdAdd", "Help_cmdHelp"}
                 Dim langArr() As String
                 Dim langRow As Resco.Controls.Row
@@ -236,7 +236,7 @@ Public Class frm_Help
                 For Each langTyp As String In langTypArr
                     With Me.ladvHelp
                         langRow = New Resco.Controls.Row(0, 0, 2)
-                        langArr = LibSQL.getMessage(langTyp).Split("|")
+                        langArr = HelpText.getMessage(langTyp).Split("|")
                         langRow.Item(0) = langArr(0)
                         langRow.Item(1) = langArr(1)
                         .DataRows.Add(langRow)
@@ -247,8 +247,8 @@ Public Class frm_Help
                 Me.tbarMain.Buttons(0).Enabled = False
                 Me.tbarMain.Buttons(1).Enabled = False
                 Me.tbarMain.Buttons(2).Pushed = True
-                Dim LibSQL As New int_pW_LanguageText("CIHelp")
-                Me.lblHeader_Help.Text = LibSQL.getMessage("lbl_Header")
+                Dim HelpText As New int_pW_LanguageText("CIHelp")
+                Me.lblHeader_Help.Text = HelpText.getMessage("lbl_Header")
                 Dim langTypArr() As String = {"Help_LicenceKey", "Help_InfoVersion", "Help_cmdCancel", _
                                               "Help_cmdSave", "Help_cmdHelp"}
                 Dim langArr() As String
@@ -257,7 +257,7 @@ Public Class frm_Help
                 For Each langTyp As String In langTypArr
                     With Me.ladvHelp
                         langRow = New Resco.Controls.Row(0, 0, 2)
-                        langArr = LibSQL.getMessage(langTyp).Split("|")
+                        langArr = HelpText.getMessage(langTyp).Split("|")
                         langRow.Item(0) = langArr(0)
                         langRow.Item(1) = langArr(1)
                         .DataRows.Add(langRow)
@@ -268,8 +268,8 @@ Public Class frm_Help
                 Me.tbarMain.Buttons(0).Enabled = False
                 Me.tbarMain.Buttons(1).Enabled = False
                 Me.tbarMain.Buttons(2).Pushed = True
-                Dim LibSQL As New int_pW_LanguageText("CIHelp")
-                Me.lblHeader_Help.Text = LibSQL.getMessage("lbl_Header")
+                Dim HelpText As New int_pW_LanguageText("CIHelp")
+                Me.lblHeader_Help.Text = HelpText.getMessage("lbl_Header")
                 Dim langTypArr() As String = {"Help_Settings", "Help_SetAutoTask", "Help_SetDelByTask", _
                                               "Help_ShowDetails", "Help_FontSize", "Help_cmdCancel", "Help_cmdSave", "Help_cmdHelp"}
                 Dim langArr() As String
@@ -278,7 +278,7 @@ Public Class frm_Help
                 For Each langTyp As String In langTypArr
                     With Me.ladvHelp
                         langRow = New Resco.Controls.Row(0, 0, 2)
-                        langArr = LibSQL.getMessage(langTyp).Split("|")
+                        langArr = HelpText.getMessage(langTyp).Split("|")
                         langRow.Item(0) = langArr(0)
                         langRow.Item(1) = langArr(1)
                         .DataRows.Add(langRow)
@@ -289,8 +289,8 @@ Public Class frm_Help
                 Me.tbarMain.Buttons(0).Enabled = False
                 Me.tbarMain.Buttons(1).Enabled = False
                 Me.tbarMain.Buttons(2).Pushed = True
-                Dim LibSQL As New int_pW_LanguageText("CIHelp")
-                Me.lblHeader_Help.Text = LibSQL.getMessage("lbl_Header")
+                Dim HelpText As New int_pW_LanguageText("CIHelp")
+                Me.lblHeader_Help.Text = HelpText.getMessage("lbl_Header")
                 Dim langTypArr() As String = {"Help_Tasks", "Help_cmdCancel", "Help_cmdSave", "Help_cmdHelp"}
                 Dim langArr() As String
                 Dim langRow As Resco.Controls.Row
@@ -298,7 +298,7 @@ Public Class frm_Help
                 For Each langTyp As String In langTypArr
                     With Me.ladvHelp
                         langRow = New Resco.Controls.Row(0, 0, 2)
-                        langArr = LibSQL.getMessage(langTyp).Split("|")
+                        langArr = HelpText.getMessage(langTyp).Split("|")
                         langRow.Item(0) = langArr(0)
                         langRow.Item(1) = langArr(1)
                         .DataRows.Add(langRow)
@@ -310,8 +310,8 @@ Public Class frm_Help
                 Me.tbarMain.Buttons(1).Visible = False
                 Me.tbarMain.Buttons(0).Enabled = False
                 Me.tbarMain.Buttons(2).Pushed = True
-                Dim LibSQL As New int_pW_LanguageText("CIHelp")
-                Me.lblHeader_Help.Text = LibSQL.getMessage("lbl_Header")
+                Dim HelpText As New int_pW_LanguageText("CIHelp")
+                Me.lblHeader_Help.Text = HelpText.getMessage("lbl_Header")
                 Dim langTypArr() As String = {"Help_TaskImport", "Help_cmdBack", "Help_cmdHelp"}
                 Dim langArr() As String
                 Dim langRow As Resco.Controls.Row
@@ -319,7 +319,7 @@ Public Class frm_Help
                 For Each langTyp As String In langTypArr
                     With Me.ladvHelp
                         langRow = New Resco.Controls.Row(0, 0, 2)
-                        langArr = LibSQL.getMessage(langTyp).Split("|")
+                        langArr = HelpText.getMessage(langTyp).Split("|")
                         langRow.Item(0) = langArr(0)
                         langRow.Item(1) = langArr(1)
                         .DataRows.Add(langRow)
