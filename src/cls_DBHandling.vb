@@ -42,8 +42,7 @@ Public Class int_pW_LanguageText
         If boolError Then
             Return "***ERR LANG***"
         Else
-            Dim table1 As New DataTable
-            table1 = dsetData.Tables(0)
+            Dim table1 As DataTable = dsetData.Tables(0)
             Dim Text As String
             Try
                 Text = CType(table1.Rows(0)(TextID), String)
@@ -63,8 +62,7 @@ Public Class int_pW_LanguageText
     Private Shared Function AppPath() As String
         'Dieser Part liefert den Pfad, von dem die ausführende Datei gestartet wurde zurück.
 
-        Dim Path As String = System.IO.Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly.GetName().CodeBase).LocalPath)
-        Return Path
+        Return System.IO.Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly.GetName().CodeBase).LocalPath)
     End Function
 
 End Class
@@ -124,7 +122,6 @@ Public Class int_pW_DatabaseHandling
     ReadOnly Property NewGUID()
 
         Get
-            Dim GUID As New OpenNETCF.GuidEx
             Return OpenNETCF.GuidEx.NewGuid.ToString
         End Get
 
@@ -269,15 +266,13 @@ Public Class int_pW_DatabaseHandling
         Dim myComm As New SqlCeCommand
         myComm.Connection = conDatabase
         Dim strSQLCommand As String
-        With modMain.int_pW_LanguageText
-            ' The config row gets fldID 0, the current version, fldAdd1 '1' and fldAdd2 '0'.
-            strSQLCommand = "INSERT INTO tblConfigs (fldID, fldVersion, fldAdd1, fldAdd2) VALUES (0, '"
-            strSQLCommand = strSQLCommand & GetVersion() & "', '1', '0')"
-            myComm.CommandText = strSQLCommand
-            myComm.ExecuteNonQuery()
+        ' The config row gets fldID 0, the current version, fldAdd1 '1' and fldAdd2 '0'.
+        strSQLCommand = "INSERT INTO tblConfigs (fldID, fldVersion, fldAdd1, fldAdd2) VALUES (0, '"
+        strSQLCommand = strSQLCommand & GetVersion() & "', '1', '0')"
+        myComm.CommandText = strSQLCommand
+        myComm.ExecuteNonQuery()
 
-            myComm.Dispose()
-        End With
+        myComm.Dispose()
 
     End Sub
 
@@ -286,7 +281,7 @@ Public Class int_pW_DatabaseHandling
     ''' intDecimal "," the text "12,5" becomes "12.5".
     ''' </summary>
     Public Function MakeDBMoney(ByVal Value As String) As String
-        Dim Val As String = Format(Value, "General Number").ToString
+        Dim Val As String = Format(Value, "General Number")
 
         Val = Val.Replace(intDecimal, ".")
         MakeDBMoney = Val
