@@ -85,9 +85,9 @@ Public Class cls_Exchange
                     strCp = "INSERT INTO tblLists (fldCat, fldListName) VALUES ('"
                     strCp = strCp & myReader("fldCatName").ToString.Replace("'", "''") & "', '"
                     strCp = strCp & myReader("fldListName").ToString.Replace("'", "''") & "')"
-                    Dim newCat As New SqlCeCommand(strCp, intConDatabase)
-                    newCat.Transaction = trans
-                    newCat.ExecuteNonQuery()
+                    Dim newList As New SqlCeCommand(strCp, intConDatabase)
+                    newList.Transaction = trans
+                    newList.ExecuteNonQuery()
                 End If
                 ' write Outlook task
                 Dim OutTask As Task
