@@ -92,7 +92,6 @@ Public Class TaskTests
                End Sub
     End Function
 
-    ' Job 10
     <Test> Public Sub TasksDialogLinksTickedItemsAndUnlinksUnticked()
         Prepare(Del, 0, "Apples", "Bread", "Milk")
         Program.Run(AddressOf OpenTasksDialog, Tick(True, True, False))
@@ -141,7 +140,6 @@ Public Class TaskTests
         Assert.That(Tasks().Count, [Is].EqualTo(1))
     End Sub
 
-    ' Job 6, task part
     <Test> Public Sub NewItemGetsItsTaskEditingUpdatesItCancellingDeletesIt()
         Prepare(Unlink & ", fldAutoTask = 1", 0)
         Program.Run(Sub(m) Program.Later(m, Sub() Program.Tap(modMain.frmMain.ladvList, 0, 3)),
@@ -178,7 +176,6 @@ Public Class TaskTests
         Assert.That(Oid("Flour"), [Is].Null)
     End Sub
 
-    ' Job 11
     <Test> Public Sub TaskImportIsRefusedUnregisteredAndBehindTheLicenceImportsTickedTasks()
         Prepare(Unlink, 1, "Apples")
         Dim call1 As Integer = Store("Call Bob", True)
@@ -235,7 +232,6 @@ Public Class TaskTests
         Assert.That(Program.Count("tblListContent"), [Is].EqualTo(1))
     End Sub
 
-    ' Job 12
     <Test> Public Sub StartSyncTakesChangedTasksAndDeletesItemsOfDeletedTasks()
         Prepare(Del, 2, "Apples", "Bread", "Milk")
         Dim t As Task = TaskOf(1)
@@ -270,7 +266,6 @@ Public Class TaskTests
         Assert.That(Program.Count("tblListContent"), [Is].EqualTo(2))
     End Sub
 
-    ' Job 13
     <Test> Public Sub DeviceTaskChangesAndDeletionsReachTheRowsAndTheScreen()
         Prepare(Del, 2, "Apples", "Bread")
         Program.Run(AddressOf Expand,
