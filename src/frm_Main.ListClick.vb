@@ -2,7 +2,7 @@ Imports OpenNETCF.Windows.Forms
 Imports System.Data.SqlServerCe
 Imports Resco.Controls.AdvancedList
 Imports System.Runtime.Remoting
-Imports InTheHand.PocketOutlook
+Imports InTheHand.WindowsMobile.PocketOutlook
 Imports cylaRia.int.ColorSelector
 Imports System.Media
 
